@@ -1,0 +1,223 @@
+Imports System.ComponentModel
+Imports System.Drawing.Drawing2D
+Imports [Shared]
+
+Namespace Brarevia.NetResize
+<ToolboxBitmap(GetType(NetResize), "NetResize.bmp"), _
+    DefaultProperty("Enabled"), _
+    DefaultEvent("BeforeControlResize"), _
+    ProvideProperty("ResizeControl", GetType(Control)), _
+    ProvideProperty("ResizeFont", GetType(Control)), _
+    ProvideProperty("ResizeLocation", GetType(Control)), _
+    ProvideProperty("ResizeChildren", GetType(Control)), _
+    ProvideProperty("ResizeSize", GetType(Control)), _
+    ProvideProperty("ResizeTextBoxMultiline", GetType(TextBox))> _
+Partial Public Class NetResize
+    Inherits System.ComponentModel.Component
+    Implements ISupportInitialize, IExtenderProvider
+
+    Private _components As System.ComponentModel.IContainer
+
+#Region "Public Events"
+    <Description("This event is fired after a control is resized")> Public Event AfterControlResize As AfterControlResizeEventHandler
+    <Description("This event is fired after a Form is resized.")> Public Event AfterFormResize As AfterFormResizeEventHandler
+    <Description("This event is fired after a Form is resized.")> Public Event AfterFormResizing As AfterFormResizingEventHandler
+    <Description("This event is fired before a control need to be resized.")> Public Event BeforeControlResize As BeforeControlResizeEventHandler
+    <Description("This event is fired before a Form will be resized.")> Public Event BeforeFormResize As BeforeFormResizeEventHandler
+    <Description("This event is fired before a Form will be resized.")> Public Event BeforeFormResizing As BeforeFormResizingEventHandler
+    <Description("This event is fired every time a control in the hosted form receive focus.")> Public Event ControlChangeFocus As ControlChangeFocusEventHandler
+#End Region
+
+    Private _isInitializing As Boolean = False
+    ''' <summary>
+    ''' Entries are keyed by control reference, so each control has at most one entry.
+    ''' </summary>
+    Private _controlInfos As New Dictionary(Of Control, ControlResizeInfo)
+    Private _formBounds As Rectangle = Rectangle.Empty
+    ''' <summary>
+    ''' A factor of 1 means no scaling. For example, a form that grows from 400 to 600 pixels wide
+    ''' gives 1.5.
+    ''' </summary>
+    Private _horizontalScaleFactor As Single = 1
+    Private _verticalScaleFactor As Single = 1
+    Private _fontScaleBase As Single = 1
+    Private _isDataGridResizeEnabled As Boolean = False
+    Private _columnsAutoSizeMode As DataGridViewAutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
+    Private _autoSizeColumnsEnabled As Boolean = True
+    Private _rowsAutoSizeMode As DataGridViewAutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCellsExceptHeaders
+    Private _rowsAutoSizeEnabled As Boolean = False
+    Private _wrapTextBoxes As Boolean = False
+    Private _columnHeaderResizeStyle As ColumnHeaderAutoResizeStyle = ColumnHeaderAutoResizeStyle.ColumnContent
+    Private _hasDataGridView As Boolean = False
+    Private _disposeStarted As Boolean = False
+    Private _resizeChildrenEnabled As Boolean = True
+    ''' <summary>
+    ''' 96 DPI is the Windows 100% baseline. At 144 DPI the ratio is 1.5.
+    ''' </summary>
+    Private _baseDpi As Integer = 96
+    Private _fontFactor As Single = 1
+    Private _bypassFontCache As Boolean = False
+    Private _redrawEnabled As Boolean = True
+    Private _childControls As New List(Of Control)
+    Private _anchoredControls As New List(Of Control)
+    Private _controlSettings As New Dictionary(Of String, ControlResizeState)
+    Private _pendingControls As New List(Of Control)
+    Private _fontScaleEnabled As Boolean = True
+    Private _dialogTransparent As Boolean = True
+    Private _fontScalePercent As Integer = 100
+    Private _redoShortcutEnabled As Boolean = True
+    ''' <summary>
+    ''' The hotkey is a flag combination, Ctrl+Shift+Z, and a key event must match the whole
+    ''' combination.
+    ''' </summary>
+    Private _fontScaleHotKey As Keys = Keys.Z Or Keys.Shift Or Keys.Control
+    Private _fadeEffect As Boolean = False
+    Private _borderWidth As Integer = 15
+    Private _isGradientBackground As Boolean = False
+    Private _drawGradient As Boolean = False
+    Private _gradientEndColor2 As Color = SystemColors.Control
+    Private _gradientMode As LinearGradientMode = LinearGradientMode.Vertical
+    Private _gradientEndColor As Color = SystemColors.ControlLightLight
+    Private _isInitialized As Boolean = False
+    Private _isFormLoadDeferred As Boolean = False
+    Private _hasSnapshot As Boolean = False
+    Private _formLoaded As Boolean = False
+    Private _resizeOnLoad As Boolean = True
+    Private _widthScale As Single = 1
+    Private _heightScale As Single = 1
+    Private _textScale As Single = 1
+    Private _lastFormBounds As Rectangle = Rectangle.Empty
+    Private _lastFormWidth As Integer = 0
+    Private _lastFormHeight As Integer = 0
+    Private _wasMinimized As Boolean = False
+    Private _formLeftOffset As Integer = 0
+    Private _formTopOffset As Integer = 0
+    Private _lastWindowState As FormWindowState = FormWindowState.Normal
+    Private _isParentContainerResizing As Boolean = False
+    Private _hostContainer As ContainerControl = Nothing
+    Private WithEvents m_ParentForm As Form = Nothing
+    Private _formClosed As Boolean = False
+    Private _isFormLoaded As Boolean = False
+
+    ''' <summary>
+    ''' These start as empty arrays rather than Nothing, so they can be enumerated before any
+    ''' snapshot is taken.
+    ''' </summary>
+    Private _beforeResizeSnapshots() As ControlProperty = {}
+    Private _afterResizeSnapshots() As ControlProperty = {}
+    Private _cachedSnapshots() As ControlProperty = {}
+    Private _fontCacheEnabled As Boolean = True
+    Private _fontCache As New Dictionary(Of String, Font)
+    Private _resizeMode As ResizeModeEnum = ResizeModeEnum.rmExtended
+
+    Private Const _isDebugEnabled As Boolean = False
+
+    Private _isSuspended As Boolean = False
+
+#Region "Public Constructors"
+    ''' <summary>
+    ''' A Nothing container is allowed. Otherwise the container takes ownership and disposes this
+    ''' component along with itself.
+    ''' </summary>
+    <System.Diagnostics.DebuggerNonUserCode()> Public Sub New(ByVal container As System.ComponentModel.IContainer)
+        Me.New()
+        If (container IsNot Nothing) Then
+            container.Add(Me)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Every other constructor chains to this one, so the default settings and the components
+    ''' container always exist before any form is attached.
+    ''' </summary>
+    <System.Diagnostics.DebuggerNonUserCode()> Public Sub New()
+        MyBase.New()
+        Me.RegisterDefaultSettings()
+        Me.InitializeComponent()
+    End Sub
+
+    <Description("This constructor can be used to host specified Form object at runtime.")> Public Sub New(ByVal oForm As Form)
+        ' Passing 0, 0 keeps the form's current size, and load handling is deferred.
+        Me.New(oForm, 0, 0, False)
+    End Sub
+
+    <Description("This constructor can be used to host specified Form object at runtime.")> Public Sub New(ByVal oForm As Form, ByVal bFormLoadEvent As Boolean)
+        Me.New(oForm, 0, 0, bFormLoadEvent)
+    End Sub
+
+    <Description("This constructor can be used to host specified Form object at runtime.")> Public Sub New(ByVal oForm As Form, ByVal iWidth As Integer, ByVal iHeight As Integer)
+        Me.New(oForm, iWidth, iHeight, False)
+    End Sub
+
+    ''' <summary>
+    ''' A starting size is applied only when both iWidth and iHeight are above zero. With either one
+    ''' at zero or below, the form keeps its current size, so passing 0, 0 means "leave as is".
+    ''' </summary>
+    <Description("This constructor can be used to host specified Form object at runtime.")> Public Sub New(ByVal oForm As Form, ByVal iWidth As Integer, ByVal iHeight As Integer, ByVal bFormLoadEvent As Boolean)
+        Me.New()
+        Me.m_ParentForm = oForm
+        If (iWidth > 0) Then
+            If (iHeight > 0) Then
+                Me.m_ParentForm.Size = New Size(iWidth, iHeight)
+            End If
+        End If
+
+        Me._isInitialized = True
+
+        ' This flag is the inverse of bFormLoadEvent, and CanResizeForm depends on it.
+        Me._isFormLoadDeferred = Not bFormLoadEvent
+
+        ' The scale factors are computed before PrepareParentForm and PerformResize, so both of
+        ' those see the factors for the size set above.
+        Me.UpdateScaleFactor()
+
+        Me.PrepareParentForm(True, bFormLoadEvent)
+
+        ' With bFormLoadEvent, the shown handling runs right here, before the first PerformResize,
+        ' rather than through the form's own event.
+        If (bFormLoadEvent = True) Then
+            Me.OnParentFormShown(Me.m_ParentForm, EventArgs.Empty)
+        End If
+
+        Me.PerformResize(True)
+    End Sub
+
+    <System.Diagnostics.DebuggerNonUserCode()> Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If (disposing) Then
+                If Not (Me._components Is Nothing) Then
+                    Me._components.Dispose()
+                End If
+            End If
+        Finally
+            ' This runs in Finally, so the base disposal still happens if disposing the inner
+            ' components throws.
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+#End Region
+
+#Region "Component Designer generated code"
+
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me._components = New System.ComponentModel.Container
+    End Sub
+
+#End Region
+
+#Region "Internal Methods/Functions"
+
+    ''' <summary>
+    ''' True only when a host form is set, a snapshot exists, initialization is done and
+    ''' _isFormLoadDeferred is set. After the runtime constructor that last flag holds only when
+    ''' bFormLoadEvent was False.
+    ''' </summary>
+    Private Function CanResizeForm() As Boolean
+        Return (Me.m_ParentForm Is Nothing = False AndAlso Me._hasSnapshot AndAlso Me._isInitialized AndAlso Me._isFormLoadDeferred)
+    End Function
+
+#End Region
+
+End Class
+End Namespace
