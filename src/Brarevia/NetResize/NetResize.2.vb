@@ -758,6 +758,78 @@ Namespace Brarevia.NetResize
         End Sub 'OnControlRemoved
 
         ''' <summary>
+        ''' Track every control of a collection, with its children.
+        ''' </summary>
+        Private Sub TrackControls( _
+                        ByVal oControls As Control.ControlCollection _
+                   )
+
+            For Each oControl As Control In oControls
+                ApplyToAddedControl(oControl)
+            Next 'oControl
+
+        End Sub 'TrackControls
+
+        ''' <summary>
+        ''' Stop tracking every control of a collection, with its children.
+        ''' </summary>
+        Private Sub UntrackControls( _
+                        ByVal oControls As Control.ControlCollection _
+                   )
+
+            For Each oControl As Control In oControls
+                OnControlRemoved(oControl)
+            Next 'oControl
+
+        End Sub 'UntrackControls
+
+        ''' <summary>
+        ''' Stop tracking a control and forget its settings.
+        ''' </summary>
+        Private Sub UntrackControl( _
+                        ByVal oControl As Control _
+                   )
+
+            Dim cControlInfo As ControlResizeInfo = FindSettings(oControl)
+
+            If Not cControlInfo Is Nothing Then
+                cControlInfo.Untrack()
+                _controlInfos.Remove(oControl)
+            End If
+
+        End Sub 'UntrackControl
+
+        ''' <summary>
+        ''' Without bUntrack, the current layout of every known control becomes its original one.
+        ''' With bUntrack, every control is untracked and its settings are dropped. bReleaseFonts
+        ''' first gives each control a font of its own, so the cached fonts can be disposed.
+        ''' </summary>
+        Private Sub ResetTrackers( _
+                        ByVal bUntrack As Boolean, _
+                        ByVal bReleaseFonts As Boolean _
+                   )
+
+            For Each cControlInfo As ControlResizeInfo In _controlInfos.Values
+                With cControlInfo.OriginalControl
+                    If bReleaseFonts Then
+                        .Font = New Font(.Font, .Font.Style)
+                    End If
+                End With
+
+                If bUntrack Then
+                    cControlInfo.Untrack()
+                Else
+                    cControlInfo.TakeSnapshot()
+                End If
+            Next 'cControlInfo
+
+            If bUntrack Then
+                _controlInfos.Clear()
+            End If
+
+        End Sub 'ResetTrackers
+
+        ''' <summary>
         ''' Standard construct used to signal the end of the initialization phase.
         ''' </summary>
         Public Sub EndInit() Implements ISupportInitialize.EndInit
@@ -828,6 +900,57 @@ Namespace Brarevia.NetResize
         End Sub 'SaveSettings
 
         ''' <summary>
+        ''' Restore the layout that SaveLayout stored for the parent form: its position, size and
+        ''' window state, or only its size with RestoreSizeOnly.
+        ''' </summary>
+        Private Sub LoadLayout()
+
+            Dim sAppName As String = Path.GetFileNameWithoutExtension(Assembly.GetAssembly(m_ParentForm.GetType()).Location)
+            Dim sFormName As String = m_ParentForm.Name
+
+            If sAppName.Length > 0 AndAlso sFormName.Length > 0 Then
+                Dim iWidth As Integer = CInt(Val(GetSetting(sAppName, sFormName, "Width", "0")))
+                Dim iHeight As Integer = CInt(Val(GetSetting(sAppName, sFormName, "Height", "0")))
+
+                ' Nothing was stored yet while the size is zero.
+                If iWidth > 0 AndAlso iHeight > 0 Then
+                    If _isSuspended Then
+                        m_ParentForm.Size = New Size(iWidth, iHeight)
+                    Else
+                        m_ParentForm.Bounds = New Rectangle( _
+                                                    CInt(Val(GetSetting(sAppName, sFormName, "Left", "0"))), _
+                                                    CInt(Val(GetSetting(sAppName, sFormName, "Top", "0"))), _
+                                                    iWidth, _
+                                                    iHeight)
+                        m_ParentForm.WindowState = CType(CInt(Val(GetSetting(sAppName, sFormName, "WindowState", "0"))), FormWindowState)
+                    End If
+                End If
+            End If
+
+        End Sub 'LoadLayout
+
+        ''' <summary>
+        ''' Save the position, size and window state of the parent form, under the same keys as
+        ''' SaveSettings. A maximized or minimized form stores its restore bounds.
+        ''' </summary>
+        Private Sub SaveLayout()
+
+            Dim sAppName As String = Path.GetFileNameWithoutExtension(Assembly.GetAssembly(m_ParentForm.GetType()).Location)
+            Dim sFormName As String = m_ParentForm.Name
+
+            If sAppName.Length > 0 AndAlso sFormName.Length > 0 Then
+                Dim rBounds As Rectangle = If(m_ParentForm.WindowState = FormWindowState.Normal, m_ParentForm.Bounds, m_ParentForm.RestoreBounds)
+
+                SaveSetting(sAppName, sFormName, "Left", rBounds.Left.ToString)
+                SaveSetting(sAppName, sFormName, "Top", rBounds.Top.ToString)
+                SaveSetting(sAppName, sFormName, "Width", rBounds.Width.ToString)
+                SaveSetting(sAppName, sFormName, "Height", rBounds.Height.ToString)
+                SaveSetting(sAppName, sFormName, "WindowState", CInt(m_ParentForm.WindowState).ToString)
+            End If
+
+        End Sub 'SaveLayout
+
+        ''' <summary>
         ''' Display the Font Scale dialog.
         ''' </summary>
         <Category("NetResize"), _
@@ -849,6 +972,20 @@ Namespace Brarevia.NetResize
             End If
 
         End Sub 'FontScaleShowDialog
+
+        ''' <summary>
+        ''' Display the About box.
+        ''' </summary>
+        <Category("NetResize"), _
+        Description("Display the About box.")> _
+        Public Sub AboutShowDialog()
+
+            ' The box is shown over the parent form when there is one.
+            Using dAbout As New AboutForm
+                Dim eResult As DialogResult = dAbout.ShowDialog(m_ParentForm)
+            End Using
+
+        End Sub 'AboutShowDialog
 
         <Description("Center the attached Form over the Desktop or MDI Parent")> _
         Public Sub FormCenter()

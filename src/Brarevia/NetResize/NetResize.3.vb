@@ -289,6 +289,8 @@ Partial Public Class NetResize
 						' control child resize (if any is anchored)
 						If TypeOf contCtrl Is TextBox Then
 							.CheckMultilineResize()
+						ElseIf TypeOf contCtrl Is Label Then
+							If _resizeOnLoad Then DirectCast(contCtrl, Label).AutoEllipsis = True
 						ElseIf TypeOf contCtrl Is ToolStrip Then
 							If newFontSize > 0 Then
 								' This is the ratio of the new font size to the size before
@@ -456,7 +458,7 @@ Partial Public Class NetResize
 
 						' The NORESIZECHILD tag stops recursion. Recursion also needs actual
 						' children.
-						Dim ChildResize As Boolean = .ChildResize AndAlso StringTagUpper <> CONSTANTS.NORESIZECHILD
+						Dim ChildResize As Boolean = .ResizeChildren AndAlso StringTagUpper <> CONSTANTS.NORESIZECHILD
 						If ChildResize Then ChildResize = contCtrl.Controls IsNot Nothing AndAlso contCtrl.HasChildren
 
 						If ChildResize Then

@@ -143,13 +143,13 @@ Partial Public Class NetResize
     End Sub
 
     ''' <summary>
-    ''' The mode is passed unchanged to children, so with any mode other than None nothing in the
-    ''' subtree is added. The Contains check keeps the list free of duplicates.
+    ''' erAll adds the control and its whole subtree, erChildren the subtree only: children are
+    ''' always visited with erAll. The Contains check keeps the list free of duplicates.
     ''' </summary>
     Private Sub CollectResizableControls(ByVal lst As List(Of Control), ByVal ctl As Control, ByVal mode As ExcludedResizeEnum)
         'adds control and children to list
 
-        If mode = ExcludedResizeEnum.None Then
+        If mode <> ExcludedResizeEnum.erChildren Then
             If Not lst.Contains(ctl) Then
                 lst.Add(ctl)
             End If
@@ -160,7 +160,7 @@ Partial Public Class NetResize
             Dim tmpchild As Control = Nothing
             For Each tmpchild In ctl.Controls
 
-                CollectResizableControls(lst, tmpchild, mode)
+                CollectResizableControls(lst, tmpchild, ExcludedResizeEnum.erAll)
             Next
 
         End If
@@ -394,6 +394,8 @@ Partial Public Class NetResize
                             _lastFormWidth = .RestoreBounds.Height
                             _lastWindowState = .WindowState
                             _lastFormBounds = m_ParentForm.ClientRectangle
+                            ' PerformResize measures its reference area anew from this one.
+                            _formBounds = Rectangle.Empty
                             ' All factors are reset to 1, making the current client rectangle the
                             ' new reference for PerformResize.
                             _widthScale = 1.0F
@@ -600,7 +602,7 @@ Partial Public Class NetResize
     <Description("This method Is For internal use only")>
     Public Sub SetResizeTextBoxMultiline(ByVal oTextBox As System.Windows.Forms.Control, ByVal bAllowMultiline As Boolean)
         Dim cResizeEnv As ControlResizeInfo = GetOrCreateSettings(oTextBox)
-        cResizeEnv.ResizeTextBoxEnabled = bAllowMultiline
+        cResizeEnv.ResizeTextBoxMultiline = bAllowMultiline
     End Sub
 #End Region
 

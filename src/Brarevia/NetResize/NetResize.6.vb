@@ -7,10 +7,6 @@ Namespace Brarevia.NetResize
     Partial Public Class NetResize
         Inherits Component
 
-        Private Property m_ParentForm As Form
-
-        Public Property ParentControl As ContainerControl
-
 #Region "Designer props"
 
         <Description("Gets/Sets if font resize  of the controls is enabled")>

@@ -98,7 +98,7 @@ Partial Public Class NetResize
     Friend Sub RaiseControlChangedFocus(ByVal ctrl As Control)
         ' The handler is copied to a local first, so a handler removed between the check and the
         ' call cannot leave it Nothing.
-        Dim handler As ControlChangeFocusEventHandler = _controlChangeFocusHandler
+        Dim handler As ControlChangeFocusEventHandler = ControlChangeFocusEvent
         If Not handler Is Nothing Then
             handler.Invoke(Me, New ControlChangedFocusEventArgs(ctrl))
         End If

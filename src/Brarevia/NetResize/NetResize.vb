@@ -219,5 +219,106 @@ Partial Public Class NetResize
 
 #End Region
 
+#Region "Host form events"
+
+    ''' <summary>
+    ''' Before the form is first shown, the original form state that a deferred hosting left for
+    ''' this moment is taken. Then the saved font scale, the saved layout and the start position
+    ''' are applied.
+    ''' </summary>
+    Private Sub OnParentFormLoad(ByVal sender As Object, ByVal e As EventArgs) Handles m_ParentForm.Load
+        Me.PrepareParentForm(True, False)
+        Me.PerformResize(True)
+        Me.LoadSettings()
+        If (Me._isInitializing) Then
+            Me.LoadLayout()
+        End If
+        If (Me._isGradientBackground) Then
+            Me.FormCenter()
+        End If
+    End Sub
+
+    Private Sub OnParentFormShown(ByVal sender As Object, ByVal e As EventArgs) Handles m_ParentForm.Shown
+        Me._formLoaded = True
+        If (Me._fadeEffect) Then
+            Me.FadeParentForm(0.0, 1.0)
+        End If
+    End Sub
+
+    Private Sub OnParentFormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles m_ParentForm.FormClosed
+        Me.SaveSettings()
+        If (Me._isInitializing) Then
+            Me.SaveLayout()
+        End If
+        If (Me._fadeEffect) Then
+            Me.FadeParentForm(1.0, 0.0)
+        End If
+        Me._formClosed = True
+    End Sub
+
+    ''' <summary>
+    ''' Steps the opacity of the form from one value to the other, FormFadeSpeed milliseconds a
+    ''' step.
+    ''' </summary>
+    Private Sub FadeParentForm(ByVal dFrom As Double, ByVal dTo As Double)
+        For iStep As Integer = 0 To 10
+            Me.m_ParentForm.Opacity = dFrom + ((dTo - dFrom) * iStep / 10)
+            Me.m_ParentForm.Update()
+            System.Threading.Thread.Sleep(Me._borderWidth)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Publishes the Enabled flag on a handle created after the component was attached.
+    ''' </summary>
+    Private Sub OnParentFormHandleCreated(ByVal sender As Object, ByVal e As EventArgs) Handles m_ParentForm.HandleCreated
+        Dim propName As String = StringResources.GetString(1698)
+        NativeMethods.SetProp(Me.m_ParentForm.Handle, propName, New IntPtr(If(Me._redrawEnabled, 1, 0)))
+    End Sub
+
+    Private Sub OnParentFormResize(ByVal sender As Object, ByVal e As EventArgs) Handles m_ParentForm.Resize
+        Me.PerformResize(False)
+        If (Me._drawGradient) Then
+            Me.m_ParentForm.Invalidate()
+        End If
+    End Sub
+
+    Private Sub OnParentFormPaint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles m_ParentForm.Paint
+        Dim rArea As Rectangle = Me.m_ParentForm.ClientRectangle
+        If (Me._drawGradient AndAlso rArea.Width > 0 AndAlso rArea.Height > 0) Then
+            Using oBrush As New LinearGradientBrush(rArea, Me._gradientEndColor, Me._gradientEndColor2, Me._gradientMode)
+                e.Graphics.FillRectangle(oBrush, rArea)
+            End Using
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The whole shortcut combination must match.
+    ''' </summary>
+    Private Sub OnParentFormKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles m_ParentForm.KeyDown
+        If (e.KeyData = Me._fontScaleHotKey AndAlso Me._fontScaleEnabled) Then
+            e.Handled = True
+            Me.FontScaleShowDialog()
+        End If
+    End Sub
+
+    Private Sub OnParentFormControlAdded(ByVal sender As Object, ByVal e As ControlEventArgs) Handles m_ParentForm.ControlAdded
+        Me.ApplyToAddedControl(e.Control)
+    End Sub
+
+    Private Sub OnParentFormControlRemoved(ByVal sender As Object, ByVal e As ControlEventArgs) Handles m_ParentForm.ControlRemoved
+        Me.OnControlRemoved(e.Control)
+    End Sub
+
+    ''' <summary>
+    ''' A disposed component lets go of its form, so the form's later resizes move nothing.
+    ''' </summary>
+    Private Sub OnDisposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
+        Me._disposeStarted = True
+        Me.m_ParentForm = Nothing
+    End Sub
+
+#End Region
+
 End Class
 End Namespace
