@@ -462,16 +462,11 @@ Partial Public Class NetResize
 						If ChildResize Then ChildResize = contCtrl.Controls IsNot Nothing AndAlso contCtrl.HasChildren
 
 						If ChildResize Then
-							' special case for TabControl tab pages and Groups
-							' Group case requires that contained controls must not be anchored to the right or bottom.
-							' If so the re-position ing (and size) does not work because their original coordinates are
-							' recorded not relatively to the groub client rectangle.
+							' special case for TabControl tab pages
 							If TypeOf contCtrl Is TabPage Then
-								' The tab page or group is fitted first, so GetClientArea measures
+								' The tab page is fitted first, so GetClientArea measures
 								' its new area.
 								SyncTabPageSize(DirectCast(contCtrl, TabPage))
-							ElseIf TypeName(contCtrl) = "GroupBox" Then
-								FitToParentClient(contCtrl)
 							End If
 
 							' save current ratio
