@@ -13,7 +13,9 @@ Partial Public Class NetResize
                                       ByVal dorepeat As Boolean)
 
         'find out how many columns are visible
-        Dim nColumnsCount As Integer = oDatagrid.Columns.GetColumnCount(DataGridViewElementStates.Visible)
+        ' Read from each column's Visible property: Mono's column State never holds the Visible
+        ' flag, so GetColumnCount and GetFirstColumn find no visible column there.
+        Dim nColumnsCount As Integer = oDatagrid.Columns.Cast(Of DataGridViewColumn)().Count(Function(c) c.Visible)
         'no columns, nothing to do
         If nColumnsCount = 0 Then
             ' Exits before SuspendLayout, so there is no Suspend/Resume pair to balance.
@@ -60,7 +62,7 @@ Partial Public Class NetResize
 
         'special case: only 1 column
         If nColumnsCount = 1 Then
-            Dim oColumn As DataGridViewColumn = oDatagrid.Columns.GetFirstColumn(DataGridViewElementStates.Visible)
+            Dim oColumn As DataGridViewColumn = oDatagrid.Columns.Cast(Of DataGridViewColumn)().FirstOrDefault(Function(c) c.Visible)
             If oColumn IsNot Nothing Then
                 oColumn.Width = nClientWidth
             End If
@@ -218,7 +220,7 @@ Partial Public Class NetResize
                         .ResumeLayout(False)
                         .PerformLayout()
                     End With
-                    SaveOriginalFormState(True, False)
+                    SaveOriginalFormState(True, bApply)
                 Else
                     SaveOriginalFormState(True, bApply)
                 End If
