@@ -38,6 +38,25 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Public Sub AllowedMultilineTextBoxTakesItsScaledHeight()
+        Dim oAllowed As TextBox = Nothing, oSingle As TextBox = Nothing
+        Dim oResizer As NetResize = ShowHosted(
+            Sub(f, r)
+                oAllowed = AddControl(Of TextBox)(f, 10, 10, 100, 20)
+                oSingle = AddControl(Of TextBox)(f, 10, 50, 100, 20)
+                r.SetResizeTextBoxMultiline(oAllowed, True)
+            End Sub)
+        Using oForm As Form = oResizer.ParentForm
+            Dim iHeight As Integer = oAllowed.Height
+            Assert.True(oResizer.GetResizeTextBoxMultiline(oAllowed))
+            ResizeClient(oForm, 600, 600)
+            Assert.True(oAllowed.Multiline)
+            Assert.Equal(iHeight * 2, oAllowed.Height)
+            Assert.False(oSingle.Multiline)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ChildrenSettingAndTagKeepTheChildren()
         Dim oPanels As New List(Of Panel), oChildren As New List(Of Button)
         Dim oResizer As NetResize = ShowHosted(

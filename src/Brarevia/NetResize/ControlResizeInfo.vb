@@ -129,19 +129,15 @@ Namespace Brarevia.NetResize
 
         ''' <summary>
         ''' A single-line TextBox keeps the height of one line of its font. When multiline text is
-        ''' allowed, a box whose scaled height holds two lines or more becomes multiline and takes
-        ''' that height.
+        ''' allowed, the box becomes multiline and takes its height scaled like the form's.
         ''' </summary>
         Friend Sub CheckMultilineResize()
             Dim oTextBox As TextBox = DirectCast(OriginalControl, TextBox)
             If ResizeTextBoxMultiline AndAlso ResizeSize AndAlso Not oTextBox.Multiline Then
-                Dim iHeight As Integer = _owner.DblToInt(Height * _owner.CurrentRatioHeight)
-                If iHeight >= 2 * oTextBox.Font.Height Then
-                    SuspendTracking()
-                    oTextBox.Multiline = True
-                    oTextBox.Height = iHeight
-                    ResumeTracking()
-                End If
+                SuspendTracking()
+                oTextBox.Multiline = True
+                oTextBox.Height = _owner.DblToInt(Height * _owner.CurrentRatioHeight)
+                ResumeTracking()
             End If
         End Sub
 
