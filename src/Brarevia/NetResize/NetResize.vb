@@ -222,9 +222,9 @@ Partial Public Class NetResize
 #Region "Host form events"
 
     ''' <summary>
-    ''' Before the form is first shown, the original form state that a deferred hosting left for
-    ''' this moment is taken. Then the saved font scale, the saved layout and the start position
-    ''' are applied.
+    ''' Before the form is first shown, the original form state is taken anew, as a deferred
+    ''' hosting asks, so a size set between hosting and load is the reference. Then the saved font
+    ''' scale, the saved layout and the start position are applied.
     ''' </summary>
     Private Sub OnParentFormLoad(ByVal sender As Object, ByVal e As EventArgs) Handles m_ParentForm.Load
         Me.PrepareParentForm(True, False)
