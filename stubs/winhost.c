@@ -79,9 +79,12 @@ int GetDpiForMonitor(void *monitor, int type, unsigned int *dpiX, unsigned int *
     return 0;
 }
 
-/* ntdll: OSVERSIONINFOEX starts with size, major, minor, build and platform id. */
+/* ntdll: OSVERSIONINFOEX starts with size, major, minor, build and platform id. Like Windows, it
+ * takes only the sizes of the wide OSVERSIONINFOW (276) and OSVERSIONINFOEXW (284). */
 int RtlGetVersion(int32_t *info)
 {
+    if (info[0] != 276 && info[0] != 284)
+        return (int)0xC000000D;
     info[1] = 10;
     info[2] = 0;
     info[3] = 19041;

@@ -40,8 +40,11 @@ Public Class ControlKindsTests
             Assert.Equal(90, oList.Columns(0).Width)
             Assert.Equal(120, oList.Columns(1).Width)
             Assert.Equal(15.0F, oItem.Font.Size)
-            Assert.Equal(New Size(120, 30), oTabs.ItemSize)
+            Assert.Equal(New Size(90, 30), oTabs.ItemSize)
             Assert.True(oLabel.AutoEllipsis)
+            oGrid.Columns(0).MinimumWidth = 60
+            ResizeClient(oForm, 200, 150)
+            Assert.Equal(60, oGrid.Columns(0).Width)
         End Using
     End Sub
 

@@ -69,6 +69,8 @@ Public Class FormHelpersTests
         Dim oResizer As NetResize = ShowHosted(Sub(f, r) oButton = AddControl(Of Button)(f, 10, 10, 80, 24))
         Using oForm As Form = oResizer.ParentForm
             Dim sngFont As Single = oButton.Font.Size
+            Dim oVersionQuery = GetType(NetResize).Assembly.GetType("Shared.NativeMethods").GetMethod("IsWindows8Point1OrGreater")
+            Assert.True(CBool(oVersionQuery.Invoke(Nothing, Nothing)))
             oResizer.DPIDesignValue = 144
             Assert.Equal(1.5F, oResizer.DPIFontFactor)
             Assert.Equal(CSng(Math.Round(sngFont, 2)) * 1.5F, oButton.Font.Size, 2)

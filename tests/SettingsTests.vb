@@ -16,6 +16,7 @@ Public Class SettingsTests
                 r.SetResizeFont(oButtons(2), False)
                 r.SetResizeControl(oButtons(3), False)
                 oButtons(4).Tag = "noResizeFont"
+                oButtons(5).Tag = New Object()
             End Sub)
         Using oForm As Form = oResizer.ParentForm
             Dim sngFont As Single = oButtons(0).Font.Size

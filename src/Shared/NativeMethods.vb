@@ -200,7 +200,7 @@ Friend Class NativeMethods
     ''' </summary>
     Public Shared Function CeilToInt(ByVal d As Double) As Integer
         Dim a As Double = Math.Truncate(d)
-        If d - a <> 0 Then a += 1
+        If d - a > 0 Then a += 1
         Return CInt(a)
     End Function
 
@@ -237,7 +237,7 @@ Friend Class NativeMethods
         End Function
     End Structure
 
-    <StructLayout(LayoutKind.Sequential)>
+    <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Unicode)>
     Public Structure OsVersionInfoEx
         Public OsVersionInfoSize As Int32
         Public MajorVersion As Int32

@@ -35,7 +35,7 @@ Partial Public Class NetResize
 						Continue For
 					End If
 
-					Dim StringTag As String = "" : If .OriginalControl.Tag IsNot Nothing Then StringTag = CType(.OriginalControl.Tag, String)
+					Dim StringTag As String = "" : If .OriginalControl.Tag IsNot Nothing Then StringTag = If(TryCast(.OriginalControl.Tag, String), "")
 					Dim StringTagUpper As String = StringTag.ToUpper
 					' Tag text is compared upper-cased, so these keywords match in any case.
 					Dim ResizeLocation As Boolean = (.ResizeLocation AndAlso StringTagUpper <> CONSTANTS.NORESIZELOCATION)
@@ -146,10 +146,8 @@ Partial Public Class NetResize
 						If TypeOf contCtrl Is TabControl Then
 
 							Dim contTabCtrl As TabControl = CType(contCtrl, TabControl)
-							' The width factor is rounded up to a whole number: 1.2 gives 2, and
-							' 0.8 gives 1. The height factor keeps the raw maximum, for example
-							' 1.2.
-							Dim widthScaleFactor As Single = NativeMethods.CeilToInt(Math.Max(FontRatio, xRatio))
+							' Both factors keep the raw maximum, for example 1.2.
+							Dim widthScaleFactor As Single = Math.Max(FontRatio, xRatio)
 							Dim heightScaleFactor = Math.Max(FontRatio, yRatio)
 
 							If contTabCtrl.SizeMode = TabSizeMode.Normal OrElse _

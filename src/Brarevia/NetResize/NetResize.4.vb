@@ -47,7 +47,7 @@ Partial Public Class NetResize
         Dim bVScrollbarIsVisible As Boolean = (oVscrollbar IsNot Nothing AndAlso oVscrollbar.Visible)
 
         'get the actually visible client area width
-        Dim nClientWidth As Integer = oDatagrid.ClientSize.Width - oDatagrid.RowHeadersWidth - (SystemInformation.BorderSize.Width * 2)
+        Dim nClientWidth As Integer = oDatagrid.ClientSize.Width - If(oDatagrid.RowHeadersVisible, oDatagrid.RowHeadersWidth, 0) - (SystemInformation.BorderSize.Width * 2)
 
         If oVscrollbar IsNot Nothing Then
             If oVscrollbar.Visible Then
@@ -64,7 +64,7 @@ Partial Public Class NetResize
         If nColumnsCount = 1 Then
             Dim oColumn As DataGridViewColumn = oDatagrid.Columns.Cast(Of DataGridViewColumn)().FirstOrDefault(Function(c) c.Visible)
             If oColumn IsNot Nothing Then
-                oColumn.Width = nClientWidth
+                oColumn.Width = Math.Max(nClientWidth, oColumn.MinimumWidth)
             End If
         Else
             'more than 1 column is visible
@@ -88,7 +88,7 @@ Partial Public Class NetResize
             Dim fPercent As Single = CSng(nClientWidth / nSumOfAllColumnWidth)
             Dim nLastResizedColumn As Integer = -1
             For Each nActualColumnIndex As Integer In oColumnlist
-                Dim nAdjustedColumnWidth As Integer = CInt(oDatagrid.Columns(nActualColumnIndex).Width * fPercent)
+                Dim nAdjustedColumnWidth As Integer = Math.Max(CInt(oDatagrid.Columns(nActualColumnIndex).Width * fPercent), oDatagrid.Columns(nActualColumnIndex).MinimumWidth)
                 oDatagrid.Columns(nActualColumnIndex).Width = nAdjustedColumnWidth
                 nLastResizedColumn = nActualColumnIndex
                 nSumOfAdjustedColumnWidths += nAdjustedColumnWidth
@@ -100,8 +100,8 @@ Partial Public Class NetResize
 
                 ' Example: three columns of 100 and a client width of 301 give fPercent of about
                 ' 1.0033, each CInt gives 100, the sum is 300, so the last column gets the
-                ' remaining 1. A correction that would leave it at zero or less is skipped.
-                If oDatagrid.Columns(nLastResizedColumn).Width + nLastColumnAdjust > 0 Then
+                ' remaining 1. A correction that would leave it below its MinimumWidth is skipped.
+                If oDatagrid.Columns(nLastResizedColumn).Width + nLastColumnAdjust >= oDatagrid.Columns(nLastResizedColumn).MinimumWidth Then
                     oDatagrid.Columns(nLastResizedColumn).Width += nLastColumnAdjust
                 End If
             End If
