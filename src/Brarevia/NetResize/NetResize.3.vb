@@ -35,7 +35,7 @@ Partial Public Class NetResize
 						Continue For
 					End If
 
-					Dim StringTag As String = "" : If .OriginalControl.Tag IsNot Nothing Then StringTag = If(TryCast(.OriginalControl.Tag, String), "")
+					Dim StringTag As String = If(TryCast(.OriginalControl.Tag, String), "")
 					Dim StringTagUpper As String = StringTag.ToUpper
 					' Tag text is compared upper-cased, so these keywords match in any case.
 					Dim ResizeLocation As Boolean = (.ResizeLocation AndAlso StringTagUpper <> CONSTANTS.NORESIZELOCATION)
