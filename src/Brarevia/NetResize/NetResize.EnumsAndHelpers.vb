@@ -57,9 +57,9 @@ Partial Public Class NetResize
 #Region "privates"
 
     Private Structure ControlProperty
-        Public Value As Object
-        Public Label As String
-        Public Rank As Integer
+        Public Target As Object
+        Public PropertyName As String
+        Public OriginalValue As Integer
     End Structure
 
 #End Region 'privates

@@ -268,13 +268,13 @@ Partial Public Class NetResize
                         Else
                             isVisible = False
                         End If
-                        If (_formBounds.IsEmpty) Then
-                            _formBounds = GetClientArea(m_ParentForm, _lastFormBounds, False)
+                        If (_originalClientArea.IsEmpty) Then
+                            _originalClientArea = GetClientArea(m_ParentForm, _originalClientRectangle, False)
                             If (m_ParentForm.ControlBox = False) AndAlso Not m_ParentForm.Location.IsEmpty Then
                                 ' Without a control box, the caption height (less one border) is
                                 ' taken off the reference height, unless the form sits at the
                                 ' origin.
-                                _formBounds.Height -= (SystemInformation.CaptionHeight - SystemInformation.BorderSize.Height)
+                                _originalClientArea.Height -= (SystemInformation.CaptionHeight - SystemInformation.BorderSize.Height)
                             End If
                         End If
 
@@ -285,19 +285,19 @@ Partial Public Class NetResize
                         ' 1200x900 give vertical 1.5 and width-based 1.5, and the horizontal
                         ' factor takes the smaller of the two. A zero reference dimension yields 0
                         ' instead of dividing by zero.
-                        _verticalScaleFactor = If(_formBounds.Height <> 0, CSng(r2.Height / _formBounds.Height), 0.0F)
-                        _fontScaleBase = If(_formBounds.Width <> 0, CSng(r2.Width / _formBounds.Width), 0.0F)
-                        _horizontalScaleFactor = Math.Min(_verticalScaleFactor, _fontScaleBase)
-                        _isFormLoaded = False
+                        _verticalScaleFactor = If(_originalClientArea.Height <> 0, CSng(r2.Height / _originalClientArea.Height), 0.0F)
+                        _horizontalScaleFactor = If(_originalClientArea.Width <> 0, CSng(r2.Width / _originalClientArea.Width), 0.0F)
+                        _fontScaleFactor = Math.Min(_verticalScaleFactor, _horizontalScaleFactor)
+                        _propertiesScaled = False
                         ' Unless forced, a resize whose three factors equal the stored ones skips
                         ' child rescaling. Only grid columns and pending hidden controls are
                         ' refreshed.
                         If bForce = False AndAlso
-                            _verticalScaleFactor = _heightScale AndAlso
-                            _fontScaleBase = _textScale AndAlso
-                            _horizontalScaleFactor = _widthScale Then
+                            _verticalScaleFactor = _lastVerticalScaleFactor AndAlso
+                            _horizontalScaleFactor = _lastHorizontalScaleFactor AndAlso
+                            _fontScaleFactor = _lastFontScaleFactor Then
                             'dimension changes are insignificant
-                            If _hasDataGridView AndAlso _isDataGridResizeEnabled AndAlso _rowsAutoSizeEnabled Then
+                            If _hasDataGridView AndAlso _isDataGridResizeEnabled AndAlso _autoResizeColsClientWidth Then
                                 For Each tmp_dg As ControlResizeInfo In _controlInfos.Values
                                     If TypeOf tmp_dg.OriginalControl Is DataGridView Then
                                         Dim tmp_fix_dg As DataGridView = CType(tmp_dg.OriginalControl, DataGridView)
@@ -317,7 +317,7 @@ Partial Public Class NetResize
                             End If
                             Exit Sub
                         End If
-                        If _redrawEnabled Then
+                        If _resizeEnabled Then
                             RaiseEvent BeforeFormResize(Me, EventArgs.Empty)
                             m_ParentForm.SuspendLayout()
                             was_suspended = True
@@ -327,15 +327,15 @@ Partial Public Class NetResize
                             If (m_ParentForm.Controls IsNot Nothing) Then
                                 If (m_ParentForm.Controls.Count > 0) Then
                                     ' resize control
-                                    ResizeChildControls(m_ParentForm, _verticalScaleFactor, _fontScaleBase, _horizontalScaleFactor, _formBounds, r2, False, False)
+                                    ResizeChildControls(m_ParentForm, _verticalScaleFactor, _horizontalScaleFactor, _fontScaleFactor, _originalClientArea, r2, False, False)
                                 End If
                             End If
                         End If
-                        ' These are stored even when _redrawEnabled is False. A later call with
+                        ' These are stored even when _resizeEnabled is False. A later call with
                         ' the same size then takes the early exit above.
-                        _heightScale = _verticalScaleFactor
-                        _textScale = _fontScaleBase
-                        _widthScale = _horizontalScaleFactor
+                        _lastVerticalScaleFactor = _verticalScaleFactor
+                        _lastHorizontalScaleFactor = _horizontalScaleFactor
+                        _lastFontScaleFactor = _fontScaleFactor
                         If was_suspended Then
                             RaiseEvent AfterFormResizing(Me, EventArgs.Empty)
                             m_ParentForm.ResumeLayout(False)
@@ -382,36 +382,36 @@ Partial Public Class NetResize
     Private Sub SaveOriginalFormState(ByVal bForce As Boolean, ByVal bApply As Boolean)
         If m_ParentForm IsNot Nothing Then
             If _hasSnapshot AndAlso _isInitialized Then
-                If Not _wasMinimized OrElse bForce Then
+                If Not _originalStateSaved OrElse bForce Then
                     If Not _isFormLoadDeferred OrElse bApply Then
-                        ' A call without force sets _wasMinimized, after which only forced calls
-                        ' update the saved state.
+                        ' A call without force sets _originalStateSaved, after which only forced
+                        ' calls update the saved state.
                         If Not bForce Then
-                            _wasMinimized = True
+                            _originalStateSaved = True
                         End If
                         With m_ParentForm
-                            _lastFormHeight = .Left
-                            _formLeftOffset = .Top
-                            _formTopOffset = .RestoreBounds.Width
-                            _lastFormWidth = .RestoreBounds.Height
-                            _lastWindowState = .WindowState
-                            _lastFormBounds = m_ParentForm.ClientRectangle
+                            _originalFormLeft = .Left
+                            _originalFormTop = .Top
+                            _originalFormWidth = .RestoreBounds.Width
+                            _originalFormHeight = .RestoreBounds.Height
+                            _originalWindowState = .WindowState
+                            _originalClientRectangle = m_ParentForm.ClientRectangle
                             ' PerformResize measures its reference area anew from this one.
-                            _formBounds = Rectangle.Empty
+                            _originalClientArea = Rectangle.Empty
                             ' All factors are reset to 1, making the current client rectangle the
                             ' new reference for PerformResize.
-                            _widthScale = 1.0F
-                            _heightScale = 1.0F
-                            _textScale = 1.0F
-                            _horizontalScaleFactor = 1.0F
+                            _lastFontScaleFactor = 1.0F
+                            _lastVerticalScaleFactor = 1.0F
+                            _lastHorizontalScaleFactor = 1.0F
+                            _fontScaleFactor = 1.0F
                             _verticalScaleFactor = 1.0F
-                            _fontScaleBase = 1.0F
-                            ' When parent container resizing is on, MinimumSize is fixed to the
+                            _horizontalScaleFactor = 1.0F
+                            ' When OriginalMinimumSize is on, MinimumSize is fixed to the
                             ' restore-bounds width and height captured above. Otherwise any
                             ' minimum and maximum size is cleared so the form can be resized
                             ' freely.
-                            If _isParentContainerResizing Then
-                                .MinimumSize = New Size(_formTopOffset, _lastFormWidth)
+                            If _originalMinimumSize Then
+                                .MinimumSize = New Size(_originalFormWidth, _originalFormHeight)
                             ElseIf Not .MinimumSize.Equals(Size.Empty) Then
                                 .MinimumSize = New Size(0, 0)
                             End If
@@ -543,10 +543,10 @@ Partial Public Class NetResize
     <DefaultValue(False)> _
     Public Property RestoreSizeOnly() As Boolean
         Get
-            Return _isSuspended
+            Return _restoreSizeOnly
         End Get
         Set(ByVal Value As Boolean)
-            _isSuspended = Value
+            _restoreSizeOnly = Value
         End Set
     End Property
 

@@ -148,7 +148,7 @@ Namespace Brarevia.NetResize
                 Dim sngNewSize As Single = sngEmSize
 
                 ' Do we have to apply the font scale factor?
-                If _resizeChildrenEnabled Then
+                If _dpiAutoResize Then
                     ' Scale font.
                     sngNewSize *= _fontFactor
                 End If
@@ -600,15 +600,15 @@ Namespace Brarevia.NetResize
                 ' throws on Size. Finally does not catch these, so they reach the caller.
                 oFont = CType(GetNestedPropertyValue(oControl, sPropertyName), Font)
                 oProperty = New ControlProperty
-                oProperty.Value = oControl
-                oProperty.Label = sPropertyName
+                oProperty.Target = oControl
+                oProperty.PropertyName = sPropertyName
                 ' The font size is stored as hundredths in an Integer, so 8.25 is stored as 825.
-                oProperty.Rank = CInt(oFont.Size * 100)
+                oProperty.OriginalValue = CInt(oFont.Size * 100)
                 ' The list must already be an array, possibly empty, because Length is read before
                 ' it grows by one slot.
-                iCount = _beforeResizeSnapshots.Length
-                ReDim Preserve _beforeResizeSnapshots(iCount)
-                _beforeResizeSnapshots(iCount) = oProperty
+                iCount = _fontProperties.Length
+                ReDim Preserve _fontProperties(iCount)
+                _fontProperties(iCount) = oProperty
             Finally
                 If Not oFont Is Nothing Then
                     oFont = Nothing
@@ -630,14 +630,14 @@ Namespace Brarevia.NetResize
             Dim iCount As Integer = 0
 
             oHeight = New ControlProperty
-            oHeight.Value = oControl
-            oHeight.Label = sPropertyName
+            oHeight.Target = oControl
+            oHeight.PropertyName = sPropertyName
             ' The current value must convert to Integer, otherwise CInt throws. The entry goes to
             ' the height list.
-            oHeight.Rank = CInt(GetNestedPropertyValue(oControl, sPropertyName))
-            iCount = _afterResizeSnapshots.Length
-            ReDim Preserve _afterResizeSnapshots(iCount)
-            _afterResizeSnapshots(iCount) = oHeight
+            oHeight.OriginalValue = CInt(GetNestedPropertyValue(oControl, sPropertyName))
+            iCount = _heightProperties.Length
+            ReDim Preserve _heightProperties(iCount)
+            _heightProperties(iCount) = oHeight
 
         End Sub
 
@@ -654,13 +654,13 @@ Namespace Brarevia.NetResize
             Dim iCount As Integer = 0
 
             oWidth = New ControlProperty
-            oWidth.Value = oControl
-            oWidth.Label = sPropertyName
+            oWidth.Target = oControl
+            oWidth.PropertyName = sPropertyName
             ' The current value must convert to Integer. The entry goes to the width list.
-            oWidth.Rank = CInt(GetNestedPropertyValue(oControl, sPropertyName))
-            iCount = _cachedSnapshots.Length
-            ReDim Preserve _cachedSnapshots(iCount)
-            _cachedSnapshots(iCount) = oWidth
+            oWidth.OriginalValue = CInt(GetNestedPropertyValue(oControl, sPropertyName))
+            iCount = _widthProperties.Length
+            ReDim Preserve _widthProperties(iCount)
+            _widthProperties(iCount) = oWidth
 
         End Sub
 
@@ -848,7 +848,7 @@ Namespace Brarevia.NetResize
         ''' </summary>
         Private Sub LoadSettings()
 
-            If _redoShortcutEnabled Then
+            If _fontScaleSaveRestore Then
 
                 If Not (m_ParentForm Is Nothing) Then
                     Dim sAppName As String = Path.GetFileNameWithoutExtension(Assembly.GetAssembly(m_ParentForm.GetType()).Location)
@@ -878,7 +878,7 @@ Namespace Brarevia.NetResize
         ''' </summary>
         Private Sub SaveSettings()
 
-            If _redoShortcutEnabled Then
+            If _fontScaleSaveRestore Then
 
                 If Not (m_ParentForm Is Nothing) Then
                     Dim sAppName As String = Path.GetFileNameWithoutExtension(Assembly.GetAssembly(m_ParentForm.GetType()).Location)
@@ -914,7 +914,7 @@ Namespace Brarevia.NetResize
 
                 ' Nothing was stored yet while the size is zero.
                 If iWidth > 0 AndAlso iHeight > 0 Then
-                    If _isSuspended Then
+                    If _restoreSizeOnly Then
                         m_ParentForm.Size = New Size(iWidth, iHeight)
                     Else
                         m_ParentForm.Bounds = New Rectangle( _

@@ -72,13 +72,10 @@ Partial Public Class NetResize
 	<Description("Gets/Sets automatic save And restore Of form state And position")>
 	Public Property AutoSaveLayout As Boolean
 		Get
-			' This property and the ones after it expose private fields whose names differ from
-			' the property names. The getters and setters here are the reference for which field
-			' holds which value.
-			Return _isInitializing
+			Return _autoSaveLayout
 		End Get
 		Set(value As Boolean)
-			_isInitializing = value
+			_autoSaveLayout = value
 		End Set
 	End Property
 #Region "Currento Ratio and resolution properties"
@@ -92,7 +89,7 @@ Partial Public Class NetResize
 	<Description("Gets the current ratio resolution used To resize Font Of controls")>
 	Public ReadOnly Property CurrentRatioFont As Single
 		Get
-			Return _horizontalScaleFactor
+			Return _fontScaleFactor
 		End Get
 	End Property 'CurrentRatioFont
 
@@ -110,7 +107,7 @@ Partial Public Class NetResize
 	<Description("Gets the current horizontal ratio resolution used To resize Widht Of controls")>
 	Public ReadOnly Property CurrentRatioWidth As Single
 		Get
-			Return _fontScaleBase
+			Return _horizontalScaleFactor
 		End Get
 	End Property 'CurrentRatioWidht
 #End Region
@@ -155,11 +152,11 @@ Partial Public Class NetResize
 	<Description("Gets/Sets If NetResize must adjusts the height Of the column headers To fit the header contents When DataGridView control will resized")>
 	Public Property DataGridViewAutoResizeHeaders As Boolean
 		Get
-			Return _autoSizeColumnsEnabled
+			Return _autoResizeHeaders
 		End Get
 		Set(value As Boolean)
-			If (_autoSizeColumnsEnabled <> value) Then
-				_autoSizeColumnsEnabled = value
+			If (_autoResizeHeaders <> value) Then
+				_autoResizeHeaders = value
 				If (Not DesignMode) Then
 					If (m_ParentForm IsNot Nothing AndAlso (_hasSnapshot)) Then Refresh()
 				End If
@@ -187,12 +184,12 @@ Partial Public Class NetResize
 	<Description("Gets/Sets If NetResize must adjusts the width Of all columns To fit Client Rectangle width Of DataGridView control")>
 	Public Property DataGridViewAutoResizeColsClientWidth As Boolean
 		Get
-			Return _rowsAutoSizeEnabled
+			Return _autoResizeColsClientWidth
 		End Get
 		Set(value As Boolean)
 			' Unlike the neighbouring setters, this one has no equality check, so assigning the
 			' current value still triggers a Refresh.
-			_rowsAutoSizeEnabled = value
+			_autoResizeColsClientWidth = value
 			If (Not DesignMode) Then
 				If (m_ParentForm IsNot Nothing AndAlso (_hasSnapshot)) Then Refresh()
 			End If
@@ -206,11 +203,11 @@ Partial Public Class NetResize
 	<Description("Gets/Sets If NetResize control apply font resize And Call automatically AutoResizeColumnHeight methods Of ListView control When resized.")>
 	Public Property ListViewAutoResize As Boolean
 		Get
-			Return _wrapTextBoxes
+			Return _listViewAutoResize
 		End Get
 		Set(value As Boolean)
-			If (_wrapTextBoxes <> value) Then
-				_wrapTextBoxes = value
+			If (_listViewAutoResize <> value) Then
+				_listViewAutoResize = value
 				If (Not DesignMode) Then
 					If (m_ParentForm IsNot Nothing AndAlso (_hasSnapshot)) Then Refresh()
 				End If
@@ -240,11 +237,11 @@ Partial Public Class NetResize
 	<Description("Gets/Sets If font size will be scaled When run-time DPI resolution Is different from design-time DPI resolution (DPIDesignValue Property).")>
 	Public Property DPIAutoResize() As Boolean
 		Get
-			Return _resizeChildrenEnabled
+			Return _dpiAutoResize
 		End Get
 		Set(value As Boolean)
-			If (value <> _resizeChildrenEnabled) Then
-				_resizeChildrenEnabled = value
+			If (value <> _dpiAutoResize) Then
+				_dpiAutoResize = value
 				' Toggling this reapplies sizing immediately through PerformResize(True).
 				PerformResize(True)
 			End If
@@ -302,14 +299,14 @@ Partial Public Class NetResize
 	<Description("Gets/Sets If controls resize Of the form Is enabled")>
 	Public Property Enabled As Boolean
 		Get
-			Return _redrawEnabled
+			Return _resizeEnabled
 		End Get
 		Set(value As Boolean)
 			' The flag is also published as a window property (1 or 0) on the form handle. This
 			' happens only when the handle already exists. ParentControl writes the same property
 			' when the component is attached to a form whose handle is already created.
-			If (value <> _redrawEnabled) Then
-				_redrawEnabled = value
+			If (value <> _resizeEnabled) Then
+				_resizeEnabled = value
 				If (Not DesignMode) Then
 					' Refresh needs the original layout snapshot. Before it exists, or in the
 					' designer, only the flag changes.
@@ -317,7 +314,7 @@ Partial Public Class NetResize
 						If (m_ParentForm IsNot Nothing AndAlso m_ParentForm.IsHandleCreated) Then
 							Dim hWnd As IntPtr = m_ParentForm.Handle
 							Dim propName As String = StringResources.GetString(1698)
-							NativeMethods.SetProp(hWnd, propName, New IntPtr(If(_redrawEnabled, 1, 0)))
+							NativeMethods.SetProp(hWnd, propName, New IntPtr(If(_resizeEnabled, 1, 0)))
 						End If
 						Refresh()
 					End If
@@ -336,32 +333,32 @@ Partial Public Class NetResize
 	''' </summary>
 	Public Property ExcludedResizeCtrl(oControl As Control, Children As ExcludedResizeEnum) As Boolean
 		Get
-			Return (_childControls.Contains(oControl) And _anchoredControls.Contains(oControl))
+			Return (_excludedControls.Contains(oControl) And _excludedFontControls.Contains(oControl))
 		End Get
 		Set(value As Boolean)
 			If value Then
-				CollectResizableControls(_childControls, oControl, Children)
-				CollectResizableControls(_anchoredControls, oControl, Children)
+				CollectResizableControls(_excludedControls, oControl, Children)
+				CollectResizableControls(_excludedFontControls, oControl, Children)
 			Else
-				RemoveControlsRecursively(_childControls, oControl)
-				RemoveControlsRecursively(_anchoredControls, oControl)
+				RemoveControlsRecursively(_excludedControls, oControl)
+				RemoveControlsRecursively(_excludedFontControls, oControl)
 			End If
 		End Set
 	End Property
 
 	''' <summary>
-	''' This touches only _anchoredControls. Font exclusion can be toggled alone, but the combined
-	''' ExcludedResize getter then reports False because the control is not also in _childControls.
+	''' This touches only _excludedFontControls. Font exclusion can be toggled alone, but the combined
+	''' ExcludedResize getter then reports False because the control is not also in _excludedControls.
 	''' </summary>
 	Public Property ExcludedResizeFont(oControl As Control, Children As ExcludedResizeEnum) As Boolean
 		Get
-			Return _anchoredControls.Contains(oControl)
+			Return _excludedFontControls.Contains(oControl)
 		End Get
 		Set(value As Boolean)
 			If value Then
-				CollectResizableControls(_anchoredControls, oControl, Children)
+				CollectResizableControls(_excludedFontControls, oControl, Children)
 			Else
-				RemoveControlsRecursively(_anchoredControls, oControl)
+				RemoveControlsRecursively(_excludedFontControls, oControl)
 			End If
 		End Set
 	End Property
@@ -371,15 +368,15 @@ Partial Public Class NetResize
 	<DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
 	Default Public Property ExcludedResize(oControl As Control, Children As ExcludedResizeEnum) As Boolean
 		Get
-			Return (_childControls.Contains(oControl) And _anchoredControls.Contains(oControl))
+			Return (_excludedControls.Contains(oControl) And _excludedFontControls.Contains(oControl))
 		End Get
 		Set(value As Boolean)
 			If value Then
-				CollectResizableControls(_childControls, oControl, Children)
-				CollectResizableControls(_anchoredControls, oControl, Children)
+				CollectResizableControls(_excludedControls, oControl, Children)
+				CollectResizableControls(_excludedFontControls, oControl, Children)
 			Else
-				RemoveControlsRecursively(_childControls, oControl)
-				RemoveControlsRecursively(_anchoredControls, oControl)
+				RemoveControlsRecursively(_excludedControls, oControl)
+				RemoveControlsRecursively(_excludedFontControls, oControl)
 			End If
 		End Set
 	End Property
@@ -425,10 +422,10 @@ Partial Public Class NetResize
 	<Description("Gets/Sets If Font Scale percent must be saved/restored into registry."), Category("NetResize"), DefaultValue(True)>
 	Public Property FontScaleSaveRestore As Boolean
 		Get
-			Return _redoShortcutEnabled
+			Return _fontScaleSaveRestore
 		End Get
 		Set(value As Boolean)
-			_redoShortcutEnabled = value
+			_fontScaleSaveRestore = value
 		End Set
 	End Property
 
@@ -455,22 +452,22 @@ Partial Public Class NetResize
 	<DefaultValue(False), Description("Override FormStartPosition Property behavior Of the form.")>
 	Public Property FormStartPositionOverride As Boolean
 		Get
-			Return _isGradientBackground
+			Return _formStartPositionOverride
 		End Get
 		Set(value As Boolean)
-			_isGradientBackground = value
+			_formStartPositionOverride = value
 		End Set
 	End Property
 
 	<DefaultValue(15), Description("Gets/Sets interval speed Of fadein/fadeout effect In milliseconds.")>
 	Public Property FormFadeSpeed As Integer
 		Get
-			Return _borderWidth
+			Return _formFadeSpeed
 		End Get
 		Set(value As Integer)
 			' Values below 1 are raised to 1, so 0 and -5 both become a 1 ms interval.
 			If value < 1 Then value = 1
-			_borderWidth = value
+			_formFadeSpeed = value
 		End Set
 	End Property
 #End Region
@@ -495,11 +492,11 @@ Partial Public Class NetResize
 	<DefaultValue(GetType(Color), "Control"), Description("Gets/Sets the background gradient End colour Of form"), Category("NetResize")>
 	Public Property GradientEndColor As Color
 		Get
-			Return _gradientEndColor2
+			Return _gradientEndColor
 		End Get
 		Set(value As Color)
-			If (_gradientEndColor2 <> value) Then
-				_gradientEndColor2 = value
+			If (_gradientEndColor <> value) Then
+				_gradientEndColor = value
 				If (m_ParentForm IsNot Nothing) Then m_ParentForm.Invalidate()
 			End If
 		End Set
@@ -521,11 +518,11 @@ Partial Public Class NetResize
 	<DefaultValue(GetType(Color), "ControlLightLight"), Description("Gets/Sets the background gradient start colour Of form"), Category("NetResize")>
 	Public Property GradientStartColor As Color
 		Get
-			Return _gradientEndColor
+			Return _gradientStartColor
 		End Get
 		Set(value As Color)
-			If (_gradientEndColor <> value) Then
-				_gradientEndColor = value
+			If (_gradientStartColor <> value) Then
+				_gradientStartColor = value
 				If (m_ParentForm IsNot Nothing) Then m_ParentForm.Invalidate()
 			End If
 		End Set
@@ -562,10 +559,10 @@ Partial Public Class NetResize
 	<DefaultValue(True), Category("NetResize"), Description("Gets/Sets If AutoEllipse Property Of all Label controls must sets To True When resized.")>
 	Public Property LabelsAutoEllipse As Boolean
 		Get
-			Return _resizeOnLoad
+			Return _labelsAutoEllipse
 		End Get
 		Set(value As Boolean)
-			_resizeOnLoad = value
+			_labelsAutoEllipse = value
 		End Set
 	End Property
 #End Region
@@ -655,7 +652,7 @@ Partial Public Class NetResize
 	<Description("Get the original client rectangle Of the Form at runtime"), Browsable(False)>
 	Public Property OriginalFormClientRectangle As Rectangle
 		Get
-			Return _lastFormBounds
+			Return _originalClientRectangle
 		End Get
 		Set(value As Rectangle)
 			' The assigned rectangle is not stored. Setting the property instead re-captures the
@@ -673,10 +670,10 @@ Partial Public Class NetResize
 	<Description("Gets/Sets the original Height Of the Form")>
 	Public Property OriginalFormHeight() As Integer
 		Get
-			Return _lastFormWidth
+			Return _originalFormHeight
 		End Get
 		Set(value As Integer)
-			_lastFormWidth = value
+			_originalFormHeight = value
 		End Set
 	End Property
 
@@ -684,10 +681,10 @@ Partial Public Class NetResize
 	<Description("Get/Sets the original Left position Of the Form"), Browsable(False)>
 	Public Property OriginalFormLeft() As Integer
 		Get
-			Return _lastFormHeight
+			Return _originalFormLeft
 		End Get
 		Set(value As Integer)
-			_lastFormHeight = value
+			_originalFormLeft = value
 		End Set
 	End Property
 
@@ -696,10 +693,10 @@ Partial Public Class NetResize
 	<Description("Gets/Sets the original Top position Of the Form")>
 	Public Property OriginalFormTop() As Integer
 		Get
-			Return _formLeftOffset
+			Return _originalFormTop
 		End Get
 		Set(value As Integer)
-			_formLeftOffset = value
+			_originalFormTop = value
 		End Set
 	End Property
 
@@ -708,20 +705,20 @@ Partial Public Class NetResize
 	<Description("Gets/Sets the original Width Of the Form")>
 	Public Property OriginalFormWidth() As Integer
 		Get
-			Return _formTopOffset
+			Return _originalFormWidth
 		End Get
 		Set(value As Integer)
-			_formTopOffset = value
+			_originalFormWidth = value
 		End Set
 	End Property
 
 	<Category("NetResize"), Description("Gets/Sets If MinimumSize Property Of form must be sets To original design time Size."), DefaultValue(False)>
 	Public Property OriginalMinimumSize As Boolean
 		Get
-			Return _isParentContainerResizing
+			Return _originalMinimumSize
 		End Get
 		Set(value As Boolean)
-			_isParentContainerResizing = value
+			_originalMinimumSize = value
 		End Set
 	End Property
 
@@ -755,7 +752,7 @@ Partial Public Class NetResize
 							If (m_ParentForm.IsHandleCreated) Then
 								Dim hWnd As IntPtr = m_ParentForm.Handle
 								Dim propName As String = StringResources.GetString(1698)
-								NativeMethods.SetProp(hWnd, propName, New IntPtr(If(_redrawEnabled, 1, 0)))
+								NativeMethods.SetProp(hWnd, propName, New IntPtr(If(_resizeEnabled, 1, 0)))
 							End If
 							' KeyPreview makes the form receive key events before the focused
 							' control.

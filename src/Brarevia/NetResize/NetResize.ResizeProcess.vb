@@ -82,9 +82,9 @@ Partial Public Class NetResize
 
 					' identify docked control resizing
 					If contCtrl.Dock = DockStyle.None Then
-						' Undocked controls that are in _childControls, or flagged AlwaysDocked,
+						' Undocked controls that are in _excludedControls, or flagged AlwaysDocked,
 						' keep their bounds.
-						If _childControls.Contains(contCtrl) OrElse .AlwaysDocked Then ResizeCoordinate = False
+						If _excludedControls.Contains(contCtrl) OrElse .AlwaysDocked Then ResizeCoordinate = False
 					Else
 						If Not .IsContainer Then
 							' Docking sets the bounds. The axis fixed by the dock is marked
@@ -103,7 +103,7 @@ Partial Public Class NetResize
 					End If
 
 					' check for a datagridview with autorowsize parameter set and the anchoring
-					If Not _fontCacheEnabled Then ResizeFont = False Else If VertAnch Then ResizeFont = False Else If _anchoredControls.Contains(contCtrl) Then ResizeFont = False Else If TypeOf contCtrl Is DataGridView Then ResizeFont = _isDataGridResizeEnabled Else If TypeOf contCtrl Is ListView Then ResizeFont = _wrapTextBoxes
+					If Not _resizeFontEnabled Then ResizeFont = False Else If VertAnch Then ResizeFont = False Else If _excludedFontControls.Contains(contCtrl) Then ResizeFont = False Else If TypeOf contCtrl Is DataGridView Then ResizeFont = _isDataGridResizeEnabled Else If TypeOf contCtrl Is ListView Then ResizeFont = _listViewAutoResize
 
 					' Fire pre-resize event
 					Dim e As New BeforeControlResizeEventArgs(contCtrl, ResizeCoordinate, ResizeFont, yRatio, xRatio, xRatio)
@@ -210,7 +210,7 @@ Partial Public Class NetResize
 								End If
 
 								' resize the column header height
-								If _autoSizeColumnsEnabled Then contDataGridView.AutoResizeColumnHeadersHeight()
+								If _autoResizeHeaders Then contDataGridView.AutoResizeColumnHeadersHeight()
 								' Auto-sizing runs after the font change, so sizes are measured
 								' with the new fonts.
 								If _rowsAutoSizeMode <> DataGridViewAutoSizeRowsMode.None Then contDataGridView.AutoResizeRows(_rowsAutoSizeMode)
@@ -288,7 +288,7 @@ Partial Public Class NetResize
 						If TypeOf contCtrl Is TextBox Then
 							.CheckMultilineResize()
 						ElseIf TypeOf contCtrl Is Label Then
-							If _resizeOnLoad Then DirectCast(contCtrl, Label).AutoEllipsis = True
+							If _labelsAutoEllipse Then DirectCast(contCtrl, Label).AutoEllipsis = True
 						ElseIf TypeOf contCtrl Is ToolStrip Then
 							If newFontSize > 0 Then
 								' This is the ratio of the new font size to the size before
@@ -300,7 +300,7 @@ Partial Public Class NetResize
 								ScaleToolStripFonts(contCtrl.Font, DirectCast(contCtrl, ToolStrip).Items, scaleFactor)
 							End If
 						ElseIf TypeOf contCtrl Is ListView Then
-							If _wrapTextBoxes Then
+							If _listViewAutoResize Then
 								Dim contListView As ListView = CType(contCtrl, ListView)
 								If contListView.View = System.Windows.Forms.View.Details Then
 									' resize columns width
@@ -331,7 +331,7 @@ Partial Public Class NetResize
 							End If
 						ElseIf TypeOf contCtrl Is DataGridView Then
 							If _isDataGridResizeEnabled Then
-								If _rowsAutoSizeEnabled Then
+								If _autoResizeColsClientWidth Then
 									' resize of Height is achieved by font resize
 									' resize columns width
 									ResizeDataGridColumns(DirectCast(contCtrl, DataGridView), True, True)
@@ -403,39 +403,39 @@ Partial Public Class NetResize
 
 					' -------------------------------------------------------------
 					' scale the stored property values once
-					If Not _isFormLoaded Then
+					If Not _propertiesScaled Then
 						' The flag is set while handling the first control, so the stored property
 						' values are scaled only once per component. They use the ratios and
 						' anchor flags of whichever control comes first.
-						_isFormLoaded = True
+						_propertiesScaled = True
 
-						For propIdx As Integer = 0 To _beforeResizeSnapshots.Length - 1
-							If _beforeResizeSnapshots(propIdx).Rank <> 0 Then
-								' Rank holds a font size times 100. For example, 825 with
+						For propIdx As Integer = 0 To _fontProperties.Length - 1
+							If _fontProperties(propIdx).OriginalValue <> 0 Then
+								' OriginalValue holds a font size times 100. For example, 825 with
 								' FontRatio 1.2 gives 8.25 * 1.2 = 9.9.
-								newContCtrlMinTextSize = _beforeResizeSnapshots(propIdx).Rank / 100
+								newContCtrlMinTextSize = _fontProperties(propIdx).OriginalValue / 100
 								newContCtrlMinTextSize = Math.Round(newContCtrlMinTextSize * FontRatio, 2)
-								contCtrlFont = CType(GetNestedPropertyValue(_beforeResizeSnapshots(propIdx).Value, _beforeResizeSnapshots(propIdx).Label), Font)
-								SetNestedProperty(_beforeResizeSnapshots(propIdx).Value, _beforeResizeSnapshots(propIdx).Label, GetScaledFont(contCtrlFont, newContCtrlMinTextSize))
+								contCtrlFont = CType(GetNestedPropertyValue(_fontProperties(propIdx).Target, _fontProperties(propIdx).PropertyName), Font)
+								SetNestedProperty(_fontProperties(propIdx).Target, _fontProperties(propIdx).PropertyName, GetScaledFont(contCtrlFont, newContCtrlMinTextSize))
 							End If
 						Next
 
 						If Not VertAnch Then
-							For propIdx As Integer = 0 To _afterResizeSnapshots.Length - 1
-								If _afterResizeSnapshots(propIdx).Rank <> 0 Then
-									newH = _afterResizeSnapshots(propIdx).Rank
+							For propIdx As Integer = 0 To _heightProperties.Length - 1
+								If _heightProperties(propIdx).OriginalValue <> 0 Then
+									newH = _heightProperties(propIdx).OriginalValue
 									newH = CInt(newH * yRatio)
-									AssignNestedProperty(_afterResizeSnapshots(propIdx).Value, _afterResizeSnapshots(propIdx).Label, newH)
+									AssignNestedProperty(_heightProperties(propIdx).Target, _heightProperties(propIdx).PropertyName, newH)
 								End If
 							Next
 						End If
 
 						If Not HorzAnch Then
-							For propIdx As Integer = 0 To _cachedSnapshots.Length - 1
-								If _cachedSnapshots(propIdx).Rank <> 0 Then
-									newW = _cachedSnapshots(propIdx).Rank
+							For propIdx As Integer = 0 To _widthProperties.Length - 1
+								If _widthProperties(propIdx).OriginalValue <> 0 Then
+									newW = _widthProperties(propIdx).OriginalValue
 									newW = CInt(newW * xRatio)
-									AssignNestedProperty(_cachedSnapshots(propIdx).Value, _cachedSnapshots(propIdx).Label, newW)
+									AssignNestedProperty(_widthProperties(propIdx).Target, _widthProperties(propIdx).PropertyName, newW)
 								End If
 							Next
 						End If

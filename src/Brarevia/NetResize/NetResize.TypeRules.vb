@@ -14,13 +14,13 @@ Namespace Brarevia.NetResize
         <DefaultValue(True)>
         Public Property ResizeFont As Boolean
             Get
-                Return _fontCacheEnabled
+                Return _resizeFontEnabled
             End Get
             Set(value As Boolean)
                 ' Setting the same value again does nothing, so a redundant assignment triggers no
                 ' refresh.
-                If _fontCacheEnabled <> value Then
-                    _fontCacheEnabled = value
+                If _resizeFontEnabled <> value Then
+                    _resizeFontEnabled = value
                     ' The refresh runs only at run time, and only once a form is attached and a
                     ' snapshot exists. Without a snapshot there is no baseline to rescale from.
                     If Not DesignMode Then

@@ -28,91 +28,91 @@ Partial Public Class NetResize
     <Description("This event is fired every time a control in the hosted form receive focus.")> Public Event ControlChangeFocus As ControlChangeFocusEventHandler
 #End Region
 
-    Private _isInitializing As Boolean = False
+    Private _autoSaveLayout As Boolean = False
     ''' <summary>
     ''' Entries are keyed by control reference, so each control has at most one entry.
     ''' </summary>
     Private _controlInfos As New Dictionary(Of Control, ControlResizeInfo)
-    Private _formBounds As Rectangle = Rectangle.Empty
+    Private _originalClientArea As Rectangle = Rectangle.Empty
     ''' <summary>
     ''' A factor of 1 means no scaling. For example, a form that grows from 400 to 600 pixels wide
     ''' gives 1.5.
     ''' </summary>
-    Private _horizontalScaleFactor As Single = 1
+    Private _fontScaleFactor As Single = 1
     Private _verticalScaleFactor As Single = 1
-    Private _fontScaleBase As Single = 1
+    Private _horizontalScaleFactor As Single = 1
     Private _isDataGridResizeEnabled As Boolean = False
     Private _columnsAutoSizeMode As DataGridViewAutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
-    Private _autoSizeColumnsEnabled As Boolean = True
+    Private _autoResizeHeaders As Boolean = True
     Private _rowsAutoSizeMode As DataGridViewAutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCellsExceptHeaders
-    Private _rowsAutoSizeEnabled As Boolean = False
-    Private _wrapTextBoxes As Boolean = False
+    Private _autoResizeColsClientWidth As Boolean = False
+    Private _listViewAutoResize As Boolean = False
     Private _columnHeaderResizeStyle As ColumnHeaderAutoResizeStyle = ColumnHeaderAutoResizeStyle.ColumnContent
     Private _hasDataGridView As Boolean = False
     Private _disposeStarted As Boolean = False
-    Private _resizeChildrenEnabled As Boolean = True
+    Private _dpiAutoResize As Boolean = True
     ''' <summary>
     ''' 96 DPI is the Windows 100% baseline. At 144 DPI the ratio is 1.5.
     ''' </summary>
     Private _baseDpi As Integer = 96
     Private _fontFactor As Single = 1
     Private _bypassFontCache As Boolean = False
-    Private _redrawEnabled As Boolean = True
-    Private _childControls As New List(Of Control)
-    Private _anchoredControls As New List(Of Control)
+    Private _resizeEnabled As Boolean = True
+    Private _excludedControls As New List(Of Control)
+    Private _excludedFontControls As New List(Of Control)
     Private _controlSettings As New Dictionary(Of String, ControlResizeState)
     Private _pendingControls As New List(Of Control)
     Private _fontScaleEnabled As Boolean = True
     Private _dialogTransparent As Boolean = True
     Private _fontScalePercent As Integer = 100
-    Private _redoShortcutEnabled As Boolean = True
+    Private _fontScaleSaveRestore As Boolean = True
     ''' <summary>
     ''' The hotkey is a flag combination, Ctrl+Shift+Z, and a key event must match the whole
     ''' combination.
     ''' </summary>
     Private _fontScaleHotKey As Keys = Keys.Z Or Keys.Shift Or Keys.Control
     Private _fadeEffect As Boolean = False
-    Private _borderWidth As Integer = 15
-    Private _isGradientBackground As Boolean = False
+    Private _formFadeSpeed As Integer = 15
+    Private _formStartPositionOverride As Boolean = False
     Private _drawGradient As Boolean = False
-    Private _gradientEndColor2 As Color = SystemColors.Control
+    Private _gradientEndColor As Color = SystemColors.Control
     Private _gradientMode As LinearGradientMode = LinearGradientMode.Vertical
-    Private _gradientEndColor As Color = SystemColors.ControlLightLight
+    Private _gradientStartColor As Color = SystemColors.ControlLightLight
     Private _isInitialized As Boolean = False
     Private _isFormLoadDeferred As Boolean = False
     Private _hasSnapshot As Boolean = False
     Private _formLoaded As Boolean = False
-    Private _resizeOnLoad As Boolean = True
-    Private _widthScale As Single = 1
-    Private _heightScale As Single = 1
-    Private _textScale As Single = 1
-    Private _lastFormBounds As Rectangle = Rectangle.Empty
-    Private _lastFormWidth As Integer = 0
-    Private _lastFormHeight As Integer = 0
-    Private _wasMinimized As Boolean = False
-    Private _formLeftOffset As Integer = 0
-    Private _formTopOffset As Integer = 0
-    Private _lastWindowState As FormWindowState = FormWindowState.Normal
-    Private _isParentContainerResizing As Boolean = False
+    Private _labelsAutoEllipse As Boolean = True
+    Private _lastFontScaleFactor As Single = 1
+    Private _lastVerticalScaleFactor As Single = 1
+    Private _lastHorizontalScaleFactor As Single = 1
+    Private _originalClientRectangle As Rectangle = Rectangle.Empty
+    Private _originalFormHeight As Integer = 0
+    Private _originalFormLeft As Integer = 0
+    Private _originalStateSaved As Boolean = False
+    Private _originalFormTop As Integer = 0
+    Private _originalFormWidth As Integer = 0
+    Private _originalWindowState As FormWindowState = FormWindowState.Normal
+    Private _originalMinimumSize As Boolean = False
     Private _hostContainer As ContainerControl = Nothing
     Private WithEvents m_ParentForm As Form = Nothing
     Private _formClosed As Boolean = False
-    Private _isFormLoaded As Boolean = False
+    Private _propertiesScaled As Boolean = False
 
     ''' <summary>
     ''' These start as empty arrays rather than Nothing, so they can be enumerated before any
     ''' snapshot is taken.
     ''' </summary>
-    Private _beforeResizeSnapshots() As ControlProperty = {}
-    Private _afterResizeSnapshots() As ControlProperty = {}
-    Private _cachedSnapshots() As ControlProperty = {}
-    Private _fontCacheEnabled As Boolean = True
+    Private _fontProperties() As ControlProperty = {}
+    Private _heightProperties() As ControlProperty = {}
+    Private _widthProperties() As ControlProperty = {}
+    Private _resizeFontEnabled As Boolean = True
     Private _fontCache As New Dictionary(Of String, Font)
     Private _resizeMode As ResizeModeEnum = ResizeModeEnum.rmExtended
 
     Private Const _isDebugEnabled As Boolean = False
 
-    Private _isSuspended As Boolean = False
+    Private _restoreSizeOnly As Boolean = False
 
 #Region "Public Constructors"
     ''' <summary>
@@ -230,10 +230,10 @@ Partial Public Class NetResize
         Me.PrepareParentForm(True, False)
         Me.PerformResize(True)
         Me.LoadSettings()
-        If (Me._isInitializing) Then
+        If (Me._autoSaveLayout) Then
             Me.LoadLayout()
         End If
-        If (Me._isGradientBackground) Then
+        If (Me._formStartPositionOverride) Then
             Me.FormCenter()
         End If
     End Sub
@@ -247,7 +247,7 @@ Partial Public Class NetResize
 
     Private Sub OnParentFormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles m_ParentForm.FormClosed
         Me.SaveSettings()
-        If (Me._isInitializing) Then
+        If (Me._autoSaveLayout) Then
             Me.SaveLayout()
         End If
         If (Me._fadeEffect) Then
@@ -264,7 +264,7 @@ Partial Public Class NetResize
         For iStep As Integer = 0 To 10
             Me.m_ParentForm.Opacity = dFrom + ((dTo - dFrom) * iStep / 10)
             Me.m_ParentForm.Update()
-            System.Threading.Thread.Sleep(Me._borderWidth)
+            System.Threading.Thread.Sleep(Me._formFadeSpeed)
         Next
     End Sub
 
@@ -273,7 +273,7 @@ Partial Public Class NetResize
     ''' </summary>
     Private Sub OnParentFormHandleCreated(ByVal sender As Object, ByVal e As EventArgs) Handles m_ParentForm.HandleCreated
         Dim propName As String = StringResources.GetString(1698)
-        NativeMethods.SetProp(Me.m_ParentForm.Handle, propName, New IntPtr(If(Me._redrawEnabled, 1, 0)))
+        NativeMethods.SetProp(Me.m_ParentForm.Handle, propName, New IntPtr(If(Me._resizeEnabled, 1, 0)))
     End Sub
 
     Private Sub OnParentFormResize(ByVal sender As Object, ByVal e As EventArgs) Handles m_ParentForm.Resize
@@ -286,7 +286,7 @@ Partial Public Class NetResize
     Private Sub OnParentFormPaint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles m_ParentForm.Paint
         Dim rArea As Rectangle = Me.m_ParentForm.ClientRectangle
         If (Me._drawGradient AndAlso rArea.Width > 0 AndAlso rArea.Height > 0) Then
-            Using oBrush As New LinearGradientBrush(rArea, Me._gradientEndColor, Me._gradientEndColor2, Me._gradientMode)
+            Using oBrush As New LinearGradientBrush(rArea, Me._gradientStartColor, Me._gradientEndColor, Me._gradientMode)
                 e.Graphics.FillRectangle(oBrush, rArea)
             End Using
         End If
