@@ -9,28 +9,26 @@ Namespace [Shared]
 <Global.System.Security.SuppressUnmanagedCodeSecurity()>
 Friend Class NativeMethods
     Public Const GwlExStyle As Integer = -20
-    Public Const MessageCode178 As Integer = 178
-    Public Const MessageCode179 As Integer = 179
-    Public Const MessageCode180 As Integer = 180
-    Public Const FlagOne As Integer = 1
-    Public Const FlagTwo As Integer = 2
+    Public Const EmGetRect As Integer = 178
+    Public Const EmSetRect As Integer = 179
+    Public Const EmSetRectNp As Integer = 180
+    Public Const EcLeftMargin As Integer = 1
+    Public Const EcRightMargin As Integer = 2
     Public Const LowWordMask As Integer = &HFFFF
-    Public Const MessageCode211 As Integer = 211
-    Public Const MessageCode212 As Integer = 212
-    Public Const FlagFour As Integer = 4
-    Public Const FlagFrame1024 As Integer = &H400
-    Public Const FlagOneAgain As Integer = 1
-    Public Const FlagAllChildren128 As Integer = &H80
-    Public Const FlagUpdateNow256 As Integer = &H100
+    Public Const EmSetMargins As Integer = 211
+    Public Const EmGetMargins As Integer = 212
+    Public Const RdwErase As Integer = 4
+    Public Const RdwFrame As Integer = &H400
+    Public Const RdwInvalidate As Integer = 1
+    Public Const RdwAllChildren As Integer = &H80
+    Public Const RdwUpdateNow As Integer = &H100
     ''' <summary>
-    ''' 1413 is 1 + 4 + 128 + 256 + 1024: FlagOne, FlagFour, FlagAllChildren128, FlagUpdateNow256
-    ''' and FlagFrame1024 combined, so one call covers the frame, the client area and all child
-    ''' windows.
+    ''' One call covers the frame, the client area and all child windows.
     ''' </summary>
-    Public Const RedrawFlagsAll As Integer = 1413
-    Public Const WindowClipChildrenStyle As Integer = &H2000000
-    Public Const MessageCode11 As Integer = 11
-    Public Const ShowCodeNine As Integer = 9
+    Public Const RedrawFlagsAll As Integer = RdwInvalidate Or RdwErase Or RdwAllChildren Or RdwUpdateNow Or RdwFrame
+    Public Const WsExComposited As Integer = &H2000000
+    Public Const WmSetRedraw As Integer = 11
+    Public Const SwRestore As Integer = 9
     Private Const LogPixelsX As Integer = 88
     Private Const LogPixelsY As Integer = 90
 

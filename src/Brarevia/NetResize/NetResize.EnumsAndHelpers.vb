@@ -155,23 +155,22 @@ Partial Public Class NetResize
         End If
 
         Dim hctrl As IntPtr = control.Handle
-        ' -20 = GWL_EXSTYLE, &H2000000 = WS_EX_COMPOSITED
-        Dim wExStyle As Integer = NativeMethods.GetWindowLongW(hctrl, -20).ToInt32()
+        Dim wExStyle As Integer = NativeMethods.GetWindowLongW(hctrl, NativeMethods.GwlExStyle).ToInt32()
         ' Tests only the composited bit; the other extended style bits are kept as they are when
         ' written back.
-        Dim currentstyle As Boolean = (wExStyle And &H2000000) = &H2000000
+        Dim currentstyle As Boolean = (wExStyle And NativeMethods.WsExComposited) = NativeMethods.WsExComposited
         If abilita Then
             If currentstyle Then Return fatto
-            wExStyle = wExStyle Or &H2000000
-            Dim r As IntPtr = NativeMethods.SetWindowLongW(hctrl, -20, wExStyle)
+            wExStyle = wExStyle Or NativeMethods.WsExComposited
+            NativeMethods.SetWindowLongW(hctrl, NativeMethods.GwlExStyle, wExStyle)
             If updateframe Then
                 NativeMethods.RedrawFrameAndChildren(hctrl)
             End If
             fatto = True
         Else
             If currentstyle Then
-                wExStyle = wExStyle And Not &H2000000
-                NativeMethods.SetWindowLongW(hctrl, -20, wExStyle)
+                wExStyle = wExStyle And Not NativeMethods.WsExComposited
+                NativeMethods.SetWindowLongW(hctrl, NativeMethods.GwlExStyle, wExStyle)
 
                 If updateframe Then
                     NativeMethods.RedrawFrameAndChildren(hctrl)

@@ -322,7 +322,7 @@ Partial Public Class NetResize
                             m_ParentForm.SuspendLayout()
                             was_suspended = True
                             'WM_SETREDRAW off
-                            If isVisible Then NativeMethods.SendMessage(m_ParentForm.Handle, 11, IntPtr.Zero, IntPtr.Zero)
+                            If isVisible Then NativeMethods.SendMessage(m_ParentForm.Handle, NativeMethods.WmSetRedraw, IntPtr.Zero, IntPtr.Zero)
                             RaiseEvent BeforeFormResizing(Me, EventArgs.Empty)
                             If (m_ParentForm.Controls IsNot Nothing) Then
                                 If (m_ParentForm.Controls.Count > 0) Then
@@ -342,7 +342,7 @@ Partial Public Class NetResize
                             If isVisible Then
                                 Dim hWnd As IntPtr = m_ParentForm.Handle
                                 'WM_SETREDRAW on
-                                NativeMethods.SendMessage(hWnd, 11, New IntPtr(1), IntPtr.Zero)
+                                NativeMethods.SendMessage(hWnd, NativeMethods.WmSetRedraw, New IntPtr(1), IntPtr.Zero)
                                 NativeMethods.RedrawFrameAndChildren(hWnd)
                                 If bMaximized Then
                                     'resize also controls which are not visible
@@ -364,7 +364,7 @@ Partial Public Class NetResize
                             If (was_suspended = True) Then
                                 If isVisible Then
                                     Dim hWnd As IntPtr = m_ParentForm.Handle
-                                    Dim hResult As IntPtr = NativeMethods.SendMessage(hWnd, 11, New IntPtr(1), IntPtr.Zero)
+                                    NativeMethods.SendMessage(hWnd, NativeMethods.WmSetRedraw, New IntPtr(1), IntPtr.Zero)
                                     NativeMethods.RedrawFrameAndChildren(hWnd)
                                 End If
                                 m_ParentForm.ResumeLayout()

@@ -29,10 +29,10 @@ Partial Public Class NetResize
 			If (client IsNot Nothing AndAlso client.IsHandleCreated) Then
 				Dim hWnd As IntPtr = client.Handle
 				'WM_SETREDRAW off
-				NativeMethods.SendMessage(hWnd, 11, IntPtr.Zero, IntPtr.Zero)
+				NativeMethods.SendMessage(hWnd, NativeMethods.WmSetRedraw, IntPtr.Zero, IntPtr.Zero)
 				oForm.Show()
 				'WM_SETREDRAW on
-				NativeMethods.SendMessage(hWnd, 11, New IntPtr(1), IntPtr.Zero)
+				NativeMethods.SendMessage(hWnd, NativeMethods.WmSetRedraw, New IntPtr(1), IntPtr.Zero)
 				NativeMethods.RedrawFrameAndChildren(hWnd)
 				Return
 			End If
@@ -53,10 +53,10 @@ Partial Public Class NetResize
 				If (client.IsHandleCreated) Then
 					Dim hWnd As IntPtr = client.Handle
 					'WM_SETREDRAW off
-					NativeMethods.SendMessage(hWnd, 11, IntPtr.Zero, IntPtr.Zero)
+					NativeMethods.SendMessage(hWnd, NativeMethods.WmSetRedraw, IntPtr.Zero, IntPtr.Zero)
 					oForm.Select()
 					'WM_SETREDRAW on
-					NativeMethods.SendMessage(hWnd, 11, New IntPtr(1), IntPtr.Zero)
+					NativeMethods.SendMessage(hWnd, NativeMethods.WmSetRedraw, New IntPtr(1), IntPtr.Zero)
 					NativeMethods.RedrawFrameAndChildren(hWnd)
 					Return
 				End If
