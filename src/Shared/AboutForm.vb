@@ -42,7 +42,7 @@ Partial Class AboutForm
             prc.StartInfo.FileName = mlink ' chm, anything http, file location...
             prc.StartInfo.WindowStyle = ProcessWindowStyle.Maximized
             prc.StartInfo.UseShellExecute = True
-            Dim prcstart As Boolean = prc.Start
+            prc.Start()
         Catch
         Finally
             If Not prc Is Nothing Then prc.Dispose()

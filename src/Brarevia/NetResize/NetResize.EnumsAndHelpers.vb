@@ -193,7 +193,7 @@ Partial Public Class NetResize
     Private Sub OnControlHandleCreated(sender As Object, e As EventArgs)
         Dim c As Control = CType(sender, Control)
         RemoveHandler c.HandleCreated, AddressOf OnControlHandleCreated
-        Dim hc As Boolean = SetCompositedStyle(c, True, False, True)
+        SetCompositedStyle(c, True, False, True)
     End Sub
 
     ''' <summary>

@@ -74,7 +74,7 @@ Partial Public Class NetResize
             For nColumnIndex As Integer = 0 To oDatagrid.Columns.Count - 1
                 If oDatagrid.Columns(nColumnIndex).Visible Then
                     'add the columnindex
-                    Dim bAdded As Boolean = oColumnlist.Add(nColumnIndex)
+                    oColumnlist.Add(nColumnIndex)
                     'sum up the columnwidths
                     nSumOfAllColumnWidth += oDatagrid.Columns(nColumnIndex).Width
                 End If
@@ -176,7 +176,7 @@ Partial Public Class NetResize
     Private Sub RemoveControlsRecursively(ByVal lst As List(Of Control), ByVal ctl As Control)
 
         If lst.Contains(ctl) Then
-            Dim bRemove As Boolean = lst.Remove(ctl)
+            lst.Remove(ctl)
         End If
 
         If HasChildControls(ctl) Then
@@ -302,7 +302,6 @@ Partial Public Class NetResize
                                     If TypeOf tmp_dg.OriginalControl Is DataGridView Then
                                         Dim tmp_fix_dg As DataGridView = CType(tmp_dg.OriginalControl, DataGridView)
                                         ResizeDataGridColumns(tmp_fix_dg, True, True)
-                                        tmp_fix_dg = Nothing
                                     End If
                                 Next
                             End If
@@ -311,7 +310,7 @@ Partial Public Class NetResize
                             If bMaximized Then
                                 'resize also controls which are not visible
                                 For Each ctl As Control In _pendingControls
-                                    Dim bDone As Boolean = SetCompositedStyle(ctl, False, False, True)
+                                    SetCompositedStyle(ctl, False, False, True)
                                 Next
                                 _pendingControls.Clear()
                             End If
@@ -347,7 +346,7 @@ Partial Public Class NetResize
                                 If bMaximized Then
                                     'resize also controls which are not visible
                                     For Each ctl As Control In _pendingControls
-                                        Dim bDone As Boolean = SetCompositedStyle(ctl, False, False, True)
+                                        SetCompositedStyle(ctl, False, False, True)
                                     Next
                                     _pendingControls.Clear()
                                 End If
@@ -452,7 +451,7 @@ Partial Public Class NetResize
             End If
 
             'Set the last property level of the last cntLevels
-            Dim tmpSetVal As Object = Versioned.CallByName(cntLevels, propertyLevels(levels), CallType.Let, NewValue)
+            Versioned.CallByName(cntLevels, propertyLevels(levels), CallType.Let, NewValue)
         Finally
             If cntLevels IsNot Nothing Then
                 cntLevels = Nothing
@@ -486,7 +485,7 @@ Partial Public Class NetResize
             End If
 
             'Set the last property level of the last cntLevels
-            Dim tmpSetVal As Object = Versioned.CallByName(cntLevels, propertyLevels(levels), CallType.Set, NewValue)
+            Versioned.CallByName(cntLevels, propertyLevels(levels), CallType.Set, NewValue)
         Finally
             If cntLevels IsNot Nothing Then
                 cntLevels = Nothing

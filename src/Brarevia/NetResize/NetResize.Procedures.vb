@@ -103,7 +103,7 @@ Namespace Brarevia.NetResize
                 For Each oControl As Control In oForm.Controls
 
                     If oControl.HasChildren Then
-                        Dim bResult As Boolean = SetCompositedStyle(oControl, False, False, True)
+                        SetCompositedStyle(oControl, False, False, True)
                     End If
 
                 Next 'oControl
@@ -125,7 +125,7 @@ Namespace Brarevia.NetResize
                 Dim oControl As Control = CType(extendee, Control)
                 ' Every control the designer asks about is registered here as a side effect, so
                 ' later lookups find settings for it even if no property is ever changed.
-                Dim cControlInfo As ControlResizeInfo = GetOrCreateSettings(oControl)
+                GetOrCreateSettings(oControl)
                 Return True
             Else
                 Return False
@@ -167,7 +167,7 @@ Namespace Brarevia.NetResize
                     Else
                         ' No, reuse the cached fonts.
                         If _fontCache.ContainsKey(sKey) Then
-                            Return DirectCast(_fontCache(sKey), Font)
+                            Return _fontCache(sKey)
                         Else
                             ' Cached fonts are shared by every control that asks for the same key,
                             ' so a font taken from the cache must not be disposed by one of them.
@@ -599,7 +599,6 @@ Namespace Brarevia.NetResize
                 ' A property that is not a Font throws InvalidCastException, and a Nothing font
                 ' throws on Size. Finally does not catch these, so they reach the caller.
                 oFont = CType(GetNestedPropertyValue(oControl, sPropertyName), Font)
-                oProperty = New ControlProperty
                 oProperty.Target = oControl
                 oProperty.PropertyName = sPropertyName
                 ' The font size is stored as hundredths in an Integer, so 8.25 is stored as 825.
@@ -629,7 +628,6 @@ Namespace Brarevia.NetResize
             Dim oHeight As ControlProperty = New ControlProperty
             Dim iCount As Integer = 0
 
-            oHeight = New ControlProperty
             oHeight.Target = oControl
             oHeight.PropertyName = sPropertyName
             ' The current value must convert to Integer, otherwise CInt throws. The entry goes to
@@ -653,7 +651,6 @@ Namespace Brarevia.NetResize
             Dim oWidth As ControlProperty = New ControlProperty
             Dim iCount As Integer = 0
 
-            oWidth = New ControlProperty
             oWidth.Target = oControl
             oWidth.PropertyName = sPropertyName
             ' The current value must convert to Integer. The entry goes to the width list.
@@ -749,7 +746,7 @@ Namespace Brarevia.NetResize
                     If _pendingControls.Contains( _
                                         oControl) Then
 
-                        Dim bRemoved As Boolean = _pendingControls.Remove(oControl)
+                        _pendingControls.Remove(oControl)
                     End If
                 End If
 
@@ -967,7 +964,7 @@ Namespace Brarevia.NetResize
                     ' act on it. Using disposes the dialog when it closes, and its result is not
                     ' used.
                     dFontScale.ResizeComponent = Me
-                    Dim eResult As DialogResult = dFontScale.ShowDialog(m_ParentForm)
+                    dFontScale.ShowDialog(m_ParentForm)
                 End Using
             End If
 
@@ -982,7 +979,7 @@ Namespace Brarevia.NetResize
 
             ' The box is shown over the parent form when there is one.
             Using dAbout As New AboutForm
-                Dim eResult As DialogResult = dAbout.ShowDialog(m_ParentForm)
+                dAbout.ShowDialog(m_ParentForm)
             End Using
 
         End Sub 'AboutShowDialog

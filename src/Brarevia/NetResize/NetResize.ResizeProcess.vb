@@ -215,7 +215,6 @@ Partial Public Class NetResize
 								' with the new fonts.
 								If _rowsAutoSizeMode <> DataGridViewAutoSizeRowsMode.None Then contDataGridView.AutoResizeRows(_rowsAutoSizeMode)
 								If _columnsAutoSizeMode <> DataGridViewAutoSizeColumnsMode.None Then contDataGridView.AutoResizeColumns(_columnsAutoSizeMode)
-								contDataGridView = Nothing
 							End If
 
 						End If
@@ -327,7 +326,6 @@ Partial Public Class NetResize
 										End Try
 									End If
 								End If
-								contListView = Nothing
 							End If
 						ElseIf TypeOf contCtrl Is DataGridView Then
 							If _isDataGridResizeEnabled Then
@@ -381,10 +379,10 @@ Partial Public Class NetResize
 
 										Else
 											With .Control
-												If CInt(.Left) <> newSubCtrlX OrElse CInt(.Top) <> newSubCtrlY Then
+												If .Left <> newSubCtrlX OrElse .Top <> newSubCtrlY Then
 													.Location = New Point(newSubCtrlX - ScrollScaleFactorX, newSubCtrlY - ScrollScaleFactorY)
 												End If
-												If CInt(.Width) <> newSubCtrlW OrElse CInt(.Height) <> newSubCtrlH Then
+												If .Width <> newSubCtrlW OrElse .Height <> newSubCtrlH Then
 													.Size = New Size(newSubCtrlW, newSubCtrlH)
 												End If
 											End With
