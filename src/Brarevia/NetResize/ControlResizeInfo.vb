@@ -30,7 +30,7 @@ Namespace Brarevia.NetResize
         ''' <summary>
         ''' The size after the last resize pass or the last change made from outside the component.
         ''' </summary>
-        Public OriginalSize As Size
+        Public LastSize As Size
         ''' <summary>
         ''' The original inner area of the control, the reference for the ratios of its children.
         ''' </summary>
@@ -38,10 +38,10 @@ Namespace Brarevia.NetResize
         ''' <summary>
         ''' The original font sizes. Zero turns font scaling off.
         ''' </summary>
-        Public FontRatio As Single
-        Public DgvDefaultCellsFontRatio As Single
-        Public DgvColumnHeadersDefaultCellsFontRatio As Single
-        Public DgvRowHeadersDefaultCellsFontRatio As Single
+        Public OriginalFontSize As Single
+        Public DgvDefaultCellsFontSize As Single
+        Public DgvColumnHeadersDefaultCellsFontSize As Single
+        Public DgvRowHeadersDefaultCellsFontSize As Single
         Public TabControlItemSize As Point
         Public TabControlMinSize As Size
         ''' <summary>
@@ -79,18 +79,18 @@ Namespace Brarevia.NetResize
                 Top = .Top
                 Width = .Width
                 Height = .Height
-                OriginalSize = .Size
+                LastSize = .Size
                 OriginalParentRectangle = _owner.GetClientArea(OriginalControl, .ClientRectangle, False)
-                FontRatio = FontSize(.Font)
+                OriginalFontSize = FontSize(.Font)
                 AlwaysDocked = (.Dock <> DockStyle.None)
                 IsContainer = .HasChildren AndAlso Not NativeMethods.ShouldResizeControl(_owner, OriginalControl)
             End With
 
             If TypeOf OriginalControl Is DataGridView Then
                 Dim oGrid As DataGridView = DirectCast(OriginalControl, DataGridView)
-                DgvDefaultCellsFontRatio = FontSize(oGrid.DefaultCellStyle.Font)
-                DgvColumnHeadersDefaultCellsFontRatio = FontSize(oGrid.ColumnHeadersDefaultCellStyle.Font)
-                DgvRowHeadersDefaultCellsFontRatio = FontSize(oGrid.RowHeadersDefaultCellStyle.Font)
+                DgvDefaultCellsFontSize = FontSize(oGrid.DefaultCellStyle.Font)
+                DgvColumnHeadersDefaultCellsFontSize = FontSize(oGrid.ColumnHeadersDefaultCellStyle.Font)
+                DgvRowHeadersDefaultCellsFontSize = FontSize(oGrid.RowHeadersDefaultCellStyle.Font)
             ElseIf TypeOf OriginalControl Is TabControl Then
                 TabControlMinSize = DirectCast(OriginalControl, TabControl).ItemSize
                 TabControlItemSize = New Point(TabControlMinSize.Width, TabControlMinSize.Height)
@@ -169,7 +169,7 @@ Namespace Brarevia.NetResize
         ''' </summary>
         Private Sub OnSizeChanged(ByVal sender As Object, ByVal e As EventArgs)
             If _trackingSuspended = 0 Then
-                OriginalSize = OriginalControl.Size
+                LastSize = OriginalControl.Size
             End If
         End Sub
 

@@ -148,7 +148,7 @@ Partial Public Class NetResize
     ''' erAll adds the control and its whole subtree, erChildren the subtree only: children are
     ''' always visited with erAll. The Contains check keeps the list free of duplicates.
     ''' </summary>
-    Private Sub CollectResizableControls(ByVal lst As List(Of Control), ByVal ctl As Control, ByVal mode As ExcludedResizeEnum)
+    Private Sub AddControlsRecursively(ByVal lst As List(Of Control), ByVal ctl As Control, ByVal mode As ExcludedResizeEnum)
         'adds control and children to list
 
         If mode <> ExcludedResizeEnum.erChildren Then
@@ -162,7 +162,7 @@ Partial Public Class NetResize
             Dim tmpchild As Control = Nothing
             For Each tmpchild In ctl.Controls
 
-                CollectResizableControls(lst, tmpchild, ExcludedResizeEnum.erAll)
+                AddControlsRecursively(lst, tmpchild, ExcludedResizeEnum.erAll)
             Next
 
         End If
@@ -170,7 +170,7 @@ Partial Public Class NetResize
     End Sub
 
     ''' <summary>
-    ''' List.Remove drops only the first match. This is enough because CollectResizableControls
+    ''' List.Remove drops only the first match. This is enough because AddControlsRecursively
     ''' never adds a control twice.
     ''' </summary>
     Private Sub RemoveControlsRecursively(ByVal lst As List(Of Control), ByVal ctl As Control)
@@ -253,7 +253,7 @@ Partial Public Class NetResize
 
         UpdateScaleFactor()
 
-        Dim bMaximized As Boolean
+        Dim bExtendedMode As Boolean
         Dim r2 As Rectangle
 
         If CanResizeForm() Then
@@ -278,9 +278,9 @@ Partial Public Class NetResize
                             End If
                         End If
 
-                        bMaximized = (_resizeMode = ResizeModeEnum.rmExtended AndAlso m_ParentForm.Visible)
+                        bExtendedMode = (_resizeMode = ResizeModeEnum.rmExtended AndAlso m_ParentForm.Visible)
                         ' when resize mode is Extended, resize also not visible controls
-                        r2 = GetClientArea(m_ParentForm, m_ParentForm.ClientRectangle, bMaximized)
+                        r2 = GetClientArea(m_ParentForm, m_ParentForm.ClientRectangle, bExtendedMode)
                         ' Example: a reference client area of 800x600 and a current one of
                         ' 1200x900 give vertical 1.5 and width-based 1.5, and the horizontal
                         ' factor takes the smaller of the two. A zero reference dimension yields 0
@@ -307,7 +307,7 @@ Partial Public Class NetResize
                             End If
                             ' In extended mode, controls queued while hidden are handled once and
                             ' the queue is cleared, so each is processed only once.
-                            If bMaximized Then
+                            If bExtendedMode Then
                                 'resize also controls which are not visible
                                 For Each ctl As Control In _pendingControls
                                     SetCompositedStyle(ctl, False, False, True)
@@ -343,7 +343,7 @@ Partial Public Class NetResize
                                 'WM_SETREDRAW on
                                 NativeMethods.SendMessage(hWnd, NativeMethods.WmSetRedraw, New IntPtr(1), IntPtr.Zero)
                                 NativeMethods.RedrawFrameAndChildren(hWnd)
-                                If bMaximized Then
+                                If bExtendedMode Then
                                     'resize also controls which are not visible
                                     For Each ctl As Control In _pendingControls
                                         SetCompositedStyle(ctl, False, False, True)

@@ -337,8 +337,8 @@ Partial Public Class NetResize
 		End Get
 		Set(value As Boolean)
 			If value Then
-				CollectResizableControls(_excludedControls, oControl, Children)
-				CollectResizableControls(_excludedFontControls, oControl, Children)
+				AddControlsRecursively(_excludedControls, oControl, Children)
+				AddControlsRecursively(_excludedFontControls, oControl, Children)
 			Else
 				RemoveControlsRecursively(_excludedControls, oControl)
 				RemoveControlsRecursively(_excludedFontControls, oControl)
@@ -356,7 +356,7 @@ Partial Public Class NetResize
 		End Get
 		Set(value As Boolean)
 			If value Then
-				CollectResizableControls(_excludedFontControls, oControl, Children)
+				AddControlsRecursively(_excludedFontControls, oControl, Children)
 			Else
 				RemoveControlsRecursively(_excludedFontControls, oControl)
 			End If
@@ -372,8 +372,8 @@ Partial Public Class NetResize
 		End Get
 		Set(value As Boolean)
 			If value Then
-				CollectResizableControls(_excludedControls, oControl, Children)
-				CollectResizableControls(_excludedFontControls, oControl, Children)
+				AddControlsRecursively(_excludedControls, oControl, Children)
+				AddControlsRecursively(_excludedFontControls, oControl, Children)
 			Else
 				RemoveControlsRecursively(_excludedControls, oControl)
 				RemoveControlsRecursively(_excludedFontControls, oControl)

@@ -42,12 +42,12 @@ Partial Public Class NetResize
 					Dim ResizeSize As Boolean = (.ResizeSize AndAlso StringTagUpper <> CONSTANTS.NORESIZESIZE)
 					Dim ResizeCoordinate As Boolean = (ResizeLocation OrElse ResizeSize)
 					' A stored font ratio of zero also disables font scaling.
-					Dim ResizeFont As Boolean = (.ResizeFont AndAlso .FontRatio <> 0 AndAlso StringTagUpper <> CONSTANTS.NORESIZEFONT)
+					Dim ResizeFont As Boolean = (.ResizeFont AndAlso .OriginalFontSize <> 0 AndAlso StringTagUpper <> CONSTANTS.NORESIZEFONT)
 					Dim HorzAnch As Boolean = InvalidateHorz
 					Dim VertAnch As Boolean = InvalidateVert
 					Dim contCtrlFont As Font = Nothing
-					Dim newContCtrlMinTextSize As Single = 0.0F
 					Dim newFontSize As Single = 0.0F
+					Dim oldFontSize As Single = 0.0F
 					Dim newX, newY, newW, newH As Integer
 					newX = 0 : newY = 0 : newW = 0 : newH = 0
 
@@ -115,23 +115,23 @@ Partial Public Class NetResize
 					' control font resizing
 					If e.FontResize AndAlso Not contCtrl.Font Is Nothing Then
 						' Save original font size that is the font size before resizing operation
-						newFontSize = contCtrl.Font.Size
+						oldFontSize = contCtrl.Font.Size
 						' This is a local copy, so the borderless-textbox adjustment does not
 						' change FontRatio, which the tab and grid code below still use.
-						Dim xfxr = FontRatio
+						Dim adjustedFontRatio = FontRatio
 
 						' Adjust the ratio of a borderless textbox.
 						If TypeOf contCtrl Is TextBox AndAlso DirectCast(contCtrl, TextBox).BorderStyle = BorderStyle.None Then
 							Dim refHeight As Integer = contCtrl.ClientRectangle.Height
 							Dim newHeight As Integer = contCtrl.ClientRectangle.Height - 2
 							' For a client height of 20, the ratio is multiplied by 18 / 20 = 0.9.
-							xfxr = xfxr * (newHeight / refHeight)
+							adjustedFontRatio = adjustedFontRatio * (newHeight / refHeight)
 						 End If
 
 						' calculate the new font size
-						newContCtrlMinTextSize = ScaleValue(.FontRatio, xfxr)
+						newFontSize = ScaleValue(.OriginalFontSize, adjustedFontRatio)
 						' Nothing means the font is not replaced.
-						contCtrlFont = GetScaledFont(contCtrl.Font, newContCtrlMinTextSize)
+						contCtrlFont = GetScaledFont(contCtrl.Font, newFontSize)
 
 						' If font size is less than minimum size does not scale
 						If Not contCtrlFont Is Nothing Then
@@ -178,13 +178,13 @@ Partial Public Class NetResize
 
 						ElseIf TypeOf contCtrl Is DataGridView Then
 
-							' Each grid style is scaled from its own stored ratio times FontRatio,
+							' Each grid style is scaled from its own stored size times FontRatio,
 							' rounded to two decimals. For example, 9 * 1.25 = 11.25.
 							If _isDataGridResizeEnabled Then
 								Dim contDataGridView As DataGridView = CType(contCtrl, DataGridView)
 
 								' resize the default cell style font
-								contCtrlFont = GetScaledFont(contDataGridView.DefaultCellStyle.Font, Math.Round(.DgvDefaultCellsFontRatio * FontRatio, 2))
+								contCtrlFont = GetScaledFont(contDataGridView.DefaultCellStyle.Font, Math.Round(.DgvDefaultCellsFontSize * FontRatio, 2))
 
 								If Not contCtrlFont Is Nothing Then
 									contDataGridView.DefaultCellStyle.Font = contCtrlFont
@@ -196,14 +196,14 @@ Partial Public Class NetResize
 								End If
 
 								' resize the column header font
-								contCtrlFont = GetScaledFont(contDataGridView.ColumnHeadersDefaultCellStyle.Font, Math.Round(.DgvColumnHeadersDefaultCellsFontRatio * FontRatio, 2))
+								contCtrlFont = GetScaledFont(contDataGridView.ColumnHeadersDefaultCellStyle.Font, Math.Round(.DgvColumnHeadersDefaultCellsFontSize * FontRatio, 2))
 
 								If Not contCtrlFont Is Nothing Then
 									contDataGridView.ColumnHeadersDefaultCellStyle.Font = contCtrlFont
 								End If
 
 								' resize the row header font
-								contCtrlFont = GetScaledFont(contDataGridView.RowHeadersDefaultCellStyle.Font, Math.Round(.DgvRowHeadersDefaultCellsFontRatio * FontRatio, 2))
+								contCtrlFont = GetScaledFont(contDataGridView.RowHeadersDefaultCellStyle.Font, Math.Round(.DgvRowHeadersDefaultCellsFontSize * FontRatio, 2))
 
 								If Not contCtrlFont Is Nothing Then
 									contDataGridView.RowHeadersDefaultCellStyle.Font = contCtrlFont
@@ -225,8 +225,8 @@ Partial Public Class NetResize
 					Dim IsScrollableControl As Boolean = TypeOf contCtrl Is ScrollableControl
 					' The offset is Value minus Minimum, and it is 0 unless the control is
 					' scrollable with AutoScroll on.
-					Dim ScrollScaleFactorX As Integer = If(IsScrollableControl AndAlso DirectCast(contCtrl, ScrollableControl).AutoScroll AndAlso Not (m_ParentForm.HorizontalScroll Is Nothing), DirectCast(contCtrl, ScrollableControl).HorizontalScroll.Value - DirectCast(contCtrl, ScrollableControl).HorizontalScroll.Minimum, 0)
-					Dim ScrollScaleFactorY As Integer = If(IsScrollableControl AndAlso DirectCast(contCtrl, ScrollableControl).AutoScroll AndAlso Not (m_ParentForm.VerticalScroll Is Nothing), DirectCast(contCtrl, ScrollableControl).VerticalScroll.Value - DirectCast(contCtrl, ScrollableControl).VerticalScroll.Minimum, 0)
+					Dim ScrollOffsetX As Integer = If(IsScrollableControl AndAlso DirectCast(contCtrl, ScrollableControl).AutoScroll AndAlso Not (m_ParentForm.HorizontalScroll Is Nothing), DirectCast(contCtrl, ScrollableControl).HorizontalScroll.Value - DirectCast(contCtrl, ScrollableControl).HorizontalScroll.Minimum, 0)
+					Dim ScrollOffsetY As Integer = If(IsScrollableControl AndAlso DirectCast(contCtrl, ScrollableControl).AutoScroll AndAlso Not (m_ParentForm.VerticalScroll Is Nothing), DirectCast(contCtrl, ScrollableControl).VerticalScroll.Value - DirectCast(contCtrl, ScrollableControl).VerticalScroll.Minimum, 0)
 
 					If e.CtrlResize Then
 
@@ -252,8 +252,8 @@ Partial Public Class NetResize
 							newW = DblToInt(newW * xRatio)
 
 							' Correction for scrollable Form BUG (see MSDN VB - ScrollableControl Class - Remarks)
-							newX = newX - ScrollScaleFactorX
-							newY = newY - ScrollScaleFactorY
+							newX = newX - ScrollOffsetX
+							newY = newY - ScrollOffsetY
 
 							' new coordinate
 							Dim specified As BoundsSpecified = BoundsSpecified.None
@@ -289,12 +289,12 @@ Partial Public Class NetResize
 						ElseIf TypeOf contCtrl Is Label Then
 							If _labelsAutoEllipse Then DirectCast(contCtrl, Label).AutoEllipsis = True
 						ElseIf TypeOf contCtrl Is ToolStrip Then
-							If newFontSize > 0 Then
+							If oldFontSize > 0 Then
 								' This is the ratio of the new font size to the size before
 								' scaling. For example, 9 to 12 gives 33.33, and then 1.333.
-								' newFontSize stays 0 when the font branch did not run, which
+								' oldFontSize stays 0 when the font branch did not run, which
 								' skips this.
-								Dim scaleFactor As Single = ((contCtrl.Font.Size - newFontSize) * 100) / newFontSize
+								Dim scaleFactor As Single = ((contCtrl.Font.Size - oldFontSize) * 100) / oldFontSize
 								scaleFactor = ((100 + scaleFactor) / 100)
 								ScaleToolStripFonts(contCtrl.Font, DirectCast(contCtrl, ToolStrip).Items, scaleFactor)
 							End If
@@ -310,11 +310,11 @@ Partial Public Class NetResize
 										Try
 											contListView.BeginUpdate()
 
-											' OriginalSize is overwritten with the current size
+											' LastSize is overwritten with the current size
 											' after every pass, so this factor is relative to the
 											' previous pass. For example, 400 to 500 gives 1.25. A
 											' stored width of zero or less gives 1.
-											scaleFactor = If(.OriginalSize.Width <= 0, 1.0, contCtrl.Size.Width / .OriginalSize.Width)
+											scaleFactor = If(.LastSize.Width <= 0, 1.0, contCtrl.Size.Width / .LastSize.Width)
 
 											If Not scaleFactor = 1.0 Then
 												For columnIdx = 0 To contListView.Columns.Count - 1
@@ -371,8 +371,8 @@ Partial Public Class NetResize
 										If TypeName(.Control) = "MdiClient" Then
 
 											With .Control
-												.Left = newSubCtrlX - ScrollScaleFactorX
-												.Top = newSubCtrlY - ScrollScaleFactorY
+												.Left = newSubCtrlX - ScrollOffsetX
+												.Top = newSubCtrlY - ScrollOffsetY
 												.Width = newSubCtrlW
 												.Height = newSubCtrlH
 											End With
@@ -380,7 +380,7 @@ Partial Public Class NetResize
 										Else
 											With .Control
 												If .Left <> newSubCtrlX OrElse .Top <> newSubCtrlY Then
-													.Location = New Point(newSubCtrlX - ScrollScaleFactorX, newSubCtrlY - ScrollScaleFactorY)
+													.Location = New Point(newSubCtrlX - ScrollOffsetX, newSubCtrlY - ScrollOffsetY)
 												End If
 												If .Width <> newSubCtrlW OrElse .Height <> newSubCtrlH Then
 													.Size = New Size(newSubCtrlW, newSubCtrlH)
@@ -411,10 +411,10 @@ Partial Public Class NetResize
 							If _fontProperties(propIdx).OriginalValue <> 0 Then
 								' OriginalValue holds a font size times 100. For example, 825 with
 								' FontRatio 1.2 gives 8.25 * 1.2 = 9.9.
-								newContCtrlMinTextSize = _fontProperties(propIdx).OriginalValue / 100
-								newContCtrlMinTextSize = Math.Round(newContCtrlMinTextSize * FontRatio, 2)
+								newFontSize = _fontProperties(propIdx).OriginalValue / 100
+								newFontSize = Math.Round(newFontSize * FontRatio, 2)
 								contCtrlFont = CType(GetNestedPropertyValue(_fontProperties(propIdx).Target, _fontProperties(propIdx).PropertyName), Font)
-								SetNestedProperty(_fontProperties(propIdx).Target, _fontProperties(propIdx).PropertyName, GetScaledFont(contCtrlFont, newContCtrlMinTextSize))
+								SetNestedProperty(_fontProperties(propIdx).Target, _fontProperties(propIdx).PropertyName, GetScaledFont(contCtrlFont, newFontSize))
 							End If
 						Next
 
@@ -446,7 +446,7 @@ Partial Public Class NetResize
 
 					' -------------------------------------------------------------
 					' new control size
-					.OriginalSize = contCtrl.Size
+					.LastSize = contCtrl.Size
 					contCtrl.ResumeLayout()
 
 					' resize control children - if any - works only when control size changes
