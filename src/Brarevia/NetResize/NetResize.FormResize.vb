@@ -128,18 +128,18 @@ Partial Public Class NetResize
 
     Private Sub UpdateScaleFactor()
         'Get the DPI of the window
-        Dim nTargetScreenDim As UInt32 = NativeMethods.GetWindowDpi(m_ParentForm)
+        Dim nTargetDpi As UInt32 = NativeMethods.GetWindowDpi(m_ParentForm)
 
         'Fall back to the base DPI, prevent a divide by 0 error.
-        If nTargetScreenDim = 0 Then
-            nTargetScreenDim = CUInt(_baseDpi)
+        If nTargetDpi = 0 Then
+            nTargetDpi = CUInt(_baseDpi)
         End If
         ' Reached only when _baseDpi is also 0, in which case fonts are left unscaled.
-        If nTargetScreenDim = 0 Then
+        If nTargetDpi = 0 Then
             _fontFactor = 1.0F
         Else
             ' Example: a base DPI of 96 on a 144 DPI window gives a factor of about 0.667.
-            _fontFactor = CSng(_baseDpi / nTargetScreenDim)
+            _fontFactor = CSng(_baseDpi / nTargetDpi)
         End If
 
     End Sub

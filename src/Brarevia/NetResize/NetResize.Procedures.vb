@@ -17,10 +17,6 @@ Namespace Brarevia.NetResize
         Implements ISupportInitialize
         Implements IExtenderProvider
 
-#Region " Private members "
-
-#End Region
-
 #Region " Private procedures "
 
         ''' <summary>

@@ -78,7 +78,7 @@ Partial Public Class NetResize
 			_autoSaveLayout = value
 		End Set
 	End Property
-#Region "Currento Ratio and resolution properties"
+#Region "Current Ratio and resolution properties"
 
 	''' <summary>
 	''' Read-only view of the current scale factors. They are updated by the resize logic, not
