@@ -133,7 +133,6 @@ Partial Public Class NetResize
 						' Nothing means the font is not replaced.
 						contCtrlFont = GetScaledFont(contCtrl.Font, newFontSize)
 
-						' If font size is less than minimum size does not scale
 						If Not contCtrlFont Is Nothing Then
 
 							.SuspendTracking()
