@@ -837,6 +837,16 @@ Namespace Brarevia.NetResize
         End Sub 'EndInit
 
         ''' <summary>
+        ''' The application name the parent form's settings are kept under: the file name of the
+        ''' form's assembly, without its extension.
+        ''' </summary>
+        Private Function GetSettingsAppName() As String
+
+            Return Path.GetFileNameWithoutExtension(Assembly.GetAssembly(m_ParentForm.GetType()).Location)
+
+        End Function 'GetSettingsAppName
+
+        ''' <summary>
         ''' Load the font scale saved for the parent form.
         ''' </summary>
         Private Sub LoadSettings()
@@ -844,7 +854,7 @@ Namespace Brarevia.NetResize
             If _fontScaleSaveRestore Then
 
                 If Not (m_ParentForm Is Nothing) Then
-                    Dim sAppName As String = Path.GetFileNameWithoutExtension(Assembly.GetAssembly(m_ParentForm.GetType()).Location)
+                    Dim sAppName As String = GetSettingsAppName()
                     Dim sFormName As String = m_ParentForm.Name
 
                     ' Settings are skipped when the assembly has no file location or the form has
@@ -874,7 +884,7 @@ Namespace Brarevia.NetResize
             If _fontScaleSaveRestore Then
 
                 If Not (m_ParentForm Is Nothing) Then
-                    Dim sAppName As String = Path.GetFileNameWithoutExtension(Assembly.GetAssembly(m_ParentForm.GetType()).Location)
+                    Dim sAppName As String = GetSettingsAppName()
                     Dim sFormName As String = m_ParentForm.Name
 
                     If sAppName.Length > 0 Then
@@ -898,7 +908,7 @@ Namespace Brarevia.NetResize
         ''' </summary>
         Private Sub LoadLayout()
 
-            Dim sAppName As String = Path.GetFileNameWithoutExtension(Assembly.GetAssembly(m_ParentForm.GetType()).Location)
+            Dim sAppName As String = GetSettingsAppName()
             Dim sFormName As String = m_ParentForm.Name
 
             If sAppName.Length > 0 AndAlso sFormName.Length > 0 Then
@@ -928,7 +938,7 @@ Namespace Brarevia.NetResize
         ''' </summary>
         Private Sub SaveLayout()
 
-            Dim sAppName As String = Path.GetFileNameWithoutExtension(Assembly.GetAssembly(m_ParentForm.GetType()).Location)
+            Dim sAppName As String = GetSettingsAppName()
             Dim sFormName As String = m_ParentForm.Name
 
             If sAppName.Length > 0 AndAlso sFormName.Length > 0 Then

@@ -312,9 +312,7 @@ Partial Public Class NetResize
 					' designer, only the flag changes.
 					If (m_ParentForm IsNot Nothing AndAlso (_hasSnapshot)) Then
 						If (m_ParentForm IsNot Nothing AndAlso m_ParentForm.IsHandleCreated) Then
-							Dim hWnd As IntPtr = m_ParentForm.Handle
-							Dim propName As String = StringResources.GetString(1698)
-							NativeMethods.SetProp(hWnd, propName, New IntPtr(If(_resizeEnabled, 1, 0)))
+							PublishEnabled()
 						End If
 						Refresh()
 					End If
@@ -750,9 +748,7 @@ Partial Public Class NetResize
 						m_ParentForm = _hostContainer.FindForm()
 						If (m_ParentForm IsNot Nothing) Then
 							If (m_ParentForm.IsHandleCreated) Then
-								Dim hWnd As IntPtr = m_ParentForm.Handle
-								Dim propName As String = StringResources.GetString(1698)
-								NativeMethods.SetProp(hWnd, propName, New IntPtr(If(_resizeEnabled, 1, 0)))
+								PublishEnabled()
 							End If
 							' KeyPreview makes the form receive key events before the focused
 							' control.

@@ -217,6 +217,14 @@ Partial Public Class NetResize
         Return (Me.m_ParentForm Is Nothing = False AndAlso Me._hasSnapshot AndAlso Me._isInitialized AndAlso Me._isFormLoadDeferred)
     End Function
 
+    ''' <summary>
+    ''' Publishes the Enabled flag (1 or 0) as a window property on the parent form's handle.
+    ''' </summary>
+    Private Sub PublishEnabled()
+        Dim propName As String = StringResources.GetString(1698)
+        NativeMethods.SetProp(Me.m_ParentForm.Handle, propName, New IntPtr(If(Me._resizeEnabled, 1, 0)))
+    End Sub
+
 #End Region
 
 #Region "Host form events"
@@ -272,8 +280,7 @@ Partial Public Class NetResize
     ''' Publishes the Enabled flag on a handle created after the component was attached.
     ''' </summary>
     Private Sub OnParentFormHandleCreated(ByVal sender As Object, ByVal e As EventArgs) Handles m_ParentForm.HandleCreated
-        Dim propName As String = StringResources.GetString(1698)
-        NativeMethods.SetProp(Me.m_ParentForm.Handle, propName, New IntPtr(If(Me._resizeEnabled, 1, 0)))
+        Me.PublishEnabled()
     End Sub
 
     Private Sub OnParentFormResize(ByVal sender As Object, ByVal e As EventArgs) Handles m_ParentForm.Resize
